@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
 
 Friend Class ActivityRegistryUpdate
     Inherits CIBEHelper
@@ -8,9 +8,9 @@ Friend Class ActivityRegistryUpdate
 
 	Private LogVersao As String = "Atualizacao 2015.034"
 
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -42,7 +42,7 @@ Friend Class ActivityRegistryUpdate
 
         SQL = "SELECT TOP 1 Pk_Actividades FROM I_Actividade WHERE Actividade=@ativ"
 
-        Dim dt As DataTable = InovarMais.Core.SQL.Q([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("ativ", numAtividade))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("ativ", numAtividade))
 
         If dt.Rows.Count = 0 Then
             Return 0
@@ -59,6 +59,6 @@ Friend Class ActivityRegistryUpdate
 
         SQL = "INSERT INTO I_Actividade (Actividade, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) VALUES (@ativ, GETDATE(), @ut, GETDATE(), @ut)"
 
-        InovarMais.Core.SQL.X([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("ativ", numAtividade), InovarMais.Core.SQL.Parameter("ut", utilizadorLOG))
+        MilaLia.Core.SQL.X([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("ativ", numAtividade), MilaLia.Core.SQL.Parameter("ut", utilizadorLOG))
     End Sub
 End Class

@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
 
 
 Friend Class ActivityUpdate2015039
@@ -8,7 +8,7 @@ Friend Class ActivityUpdate2015039
 
   Private LogVersao As String = "Atualizacao 2015.039"
 
-  Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Bd
+  Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Bd
     Get
       Return [Shared].BdItem.InvMais
     End Get

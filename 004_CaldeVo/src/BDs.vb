@@ -29,13 +29,13 @@ Friend Class BDs
     ''' True lets tables be dropped: it creates the trigger if it does not exist yet, then disables
     ''' it. False enables the trigger again.
     ''' </summary>
-    Public Shared Sub setTableAllowed(ByVal state As Boolean, ByVal BD As InovarMais.Core.Shared.BdItem)
+    Public Shared Sub setTableAllowed(ByVal state As Boolean, ByVal BD As MilaLia.Core.Shared.BdItem)
         Dim SQL As String
 
         If state Then
 
             SQL = "SELECT OBJECT_ID FROM sys.triggers WHERE name = @nome"
-            If InovarMais.Core.SQL.Q(BD, SQL, InovarMais.Core.SQL.Parameter("nome", BDs._TrigName)).Rows.Count = 0 Then
+            If MilaLia.Core.SQL.Q(BD, SQL, MilaLia.Core.SQL.Parameter("nome", BDs._TrigName)).Rows.Count = 0 Then
                 ' While enabled, the trigger raises an error and rolls back any DROP TABLE in this
                 ' database.
                 SQL = "create trigger [" & BDs._TrigName & "] on database " & vbCrLf
@@ -43,17 +43,17 @@ Friend Class BDs
                 SQL &= "as " & vbCrLf
                 SQL &= vbTab & "RAISERROR ('Dropping of tables has been disabled on this server.', 16, 1); " & vbCrLf
                 SQL &= vbTab & "rollback;"
-                InovarMais.Core.SQL.X_NoTrans(BD, SQL, 600, New System.Data.SqlClient.SqlParameter() {InovarMais.Core.SQL.EmptyParam})
+                MilaLia.Core.SQL.X_NoTrans(BD, SQL, 600, New System.Data.SqlClient.SqlParameter() {MilaLia.Core.SQL.EmptyParam})
             End If
             ''DISABLE
             SQL = "disable trigger [" & BDs._TrigName & "] on database "
-            InovarMais.Core.SQL.X_NoTrans(BD, SQL, 600, New System.Data.SqlClient.SqlParameter() {InovarMais.Core.SQL.EmptyParam})
+            MilaLia.Core.SQL.X_NoTrans(BD, SQL, 600, New System.Data.SqlClient.SqlParameter() {MilaLia.Core.SQL.EmptyParam})
         Else
             ''ENABLE
             SQL = "enable trigger [" & BDs._TrigName & "] on database "
             ' This path never creates the trigger, so it relies on an earlier call with True
             ' having created it.
-            InovarMais.Core.SQL.X_NoTrans(BD, SQL, 600, New System.Data.SqlClient.SqlParameter() {InovarMais.Core.SQL.EmptyParam})
+            MilaLia.Core.SQL.X_NoTrans(BD, SQL, 600, New System.Data.SqlClient.SqlParameter() {MilaLia.Core.SQL.EmptyParam})
         End If
     End Sub
 

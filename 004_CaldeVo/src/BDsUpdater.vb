@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions
 
 ''' <summary>
 ''' Runs the legacy updates first, then every IUpdateBD step for the chosen databases. It stops at

@@ -1,13 +1,13 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 
 Friend Class ClassificationDesignationUpdate
 	Inherits CIBEHelper
     Implements IUpdateBD
 
 	Private LogVersao As String = "Atualizacao 2015.022"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -30,7 +30,7 @@ Friend Class ClassificationDesignationUpdate
         ' zero and exact form; a row stored as '3' would not match.
         SQL = "UPDATE I_ClassificacaoInventario SET Designacao='Projectores diversos', ModifiedOn=GETDATE(),ModifiedBy=@ut "
         SQL += "WHERE classe='106' AND tipo='03' AND bem='14'"
-        InovarMais.Core.SQL.X([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("ut", LogVersao))
+        MilaLia.Core.SQL.X([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("ut", LogVersao))
 
     End Sub
 End Class

@@ -1,13 +1,13 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 Friend Class ConfigurationDefaultsUpdate
     Inherits CIBEHelper
     Implements IUpdateBD
 
 
     Private LogVersao As String = "Atualizacao 2015.032"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -27,6 +27,6 @@ Friend Class ConfigurationDefaultsUpdate
         ' With no WHERE clause, every I_Configuracao row gets these codes and loses whatever was
         ' stored. The values are text, so '05' and '01' keep their leading zero.
         SQL = "UPDATE I_Configuracao SET CO1='10', CO2='0', CO3='05', CO4='01', CO5='01', ModifiedOn=GETDATE(), ModifiedBy=@ut"
-        InovarMais.Core.SQL.X([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("ut", LogVersao))
+        MilaLia.Core.SQL.X([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("ut", LogVersao))
     End Sub
 End Class

@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
 
 ''' <summary>
 ''' Update 2015.004 for the inventory database. It pads one-character Tipo and Bem codes to two
@@ -9,9 +9,9 @@ Friend Class DatabaseUpdate2015004
     Inherits CIBEHelper
     Implements IUpdateBD
 
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
 
@@ -37,14 +37,14 @@ Friend Class DatabaseUpdate2015004
         ' Only one-character values match, so a rerun never pads twice; for example, '3'
         ' becomes '03'.
         Dim query = "UPDATE I_ClassificacaoInventario SET Tipo='0'+Tipo, ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE LEN(Tipo)=1"
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
 
         query = "UPDATE I_ClassificacaoInventario SET Bem='0'+Bem, ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE LEN(Bem)=1"
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
 
         ' This must run after both paddings. For example, '105' + '03' + '07' gives '1050307'.
         query = "UPDATE I_ClassificacaoInventario SET Classificacao=Classe+Tipo+Bem, ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR'"
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
     End Sub
 
 End Class

@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
 
 ''' <summary>
 ''' Update 2015.005 adds configuration fields and the inventory-check log tables, fixes
@@ -10,9 +10,9 @@ Friend Class DatabaseUpdate2015005
     Implements IUpdateBD
 
 
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
 
@@ -67,10 +67,10 @@ Friend Class DatabaseUpdate2015005
         ' Locks every year first so that the next statement leaves only the current year open;
         ' the order matters.
         Dim query = "UPDATE " & DAL.Tables.I_Ano & " SET " & DAL.I_Ano.Columns.Bloqueado & "=1"
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
 
         query = "UPDATE " & DAL.Tables.I_Ano & " SET " & DAL.I_Ano.Columns.Bloqueado & "=0 WHERE " & DAL.I_Ano.Columns.Ano & "=" & Date.Now.Year
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
 
 
         CorrigeClassificacoes()
@@ -81,7 +81,7 @@ Friend Class DatabaseUpdate2015005
 
     Public Sub VerificaAnos()
         Dim query = "SELECT * FROM I_Ano"
-        Dim dados = SQL.Q(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        Dim dados = SQL.Q(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
         Dim dicAnos As New Dictionary(Of Integer, Integer)
 
         For Each dr As DataRow In dados.Rows
@@ -97,22 +97,22 @@ Friend Class DatabaseUpdate2015005
         If maxAno < 2015 Then maxAno = 2015
         For n = 2000 To maxAno
             If Not dicAnos.ContainsKey(n) Then
-                SQL.X(InovarMais.Core.Shared.BdItem.Inventario, "INSERT INTO I_Ano (Ano,Bloqueado,CreatedBy,CreatedOn,ModifiedOn,ModifiedBy) VALUES(" & n & ",1,'Atualização Inovar',GETDATE(),GETDATE(),'Atualização Inovar')", SQL.EmptyParam)
+                SQL.X(MilaLia.Core.Shared.BdItem.Inventario, "INSERT INTO I_Ano (Ano,Bloqueado,CreatedBy,CreatedOn,ModifiedOn,ModifiedBy) VALUES(" & n & ",1,'Atualização Inovar',GETDATE(),GETDATE(),'Atualização Inovar')", SQL.EmptyParam)
             End If
         Next
 
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, "UPDATE I_Ano SET Bloqueado=1", SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, "UPDATE I_Ano SET Bloqueado=1", SQL.EmptyParam)
         ' maxAno is never below 2015, so with a clock set earlier this unlocks 2015, not the
         ' year unlocked in ChildRun.
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, "UPDATE I_Ano SET Bloqueado=0 WHERE Ano=" & maxAno, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, "UPDATE I_Ano SET Bloqueado=0 WHERE Ano=" & maxAno, SQL.EmptyParam)
 
         query = "SELECT Pk_Ano FROM I_Ano WHERE Ano=" & maxAno
-        dados = SQL.Q(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        dados = SQL.Q(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
         If dados.Rows.Count > 0 Then
             Dim pkAno = DataRows.Try(dados.Rows(0), "Pk_Ano", 0)
             ' Makes the open year the active one in configuration row 1. This is skipped when
             ' that year has no row.
-            SQL.X(InovarMais.Core.Shared.BdItem.Inventario, "UPDATE I_Configuracao SET Fk_Ano=" & pkAno & " WHERE Pk_Configuaracao=1", SQL.EmptyParam)
+            SQL.X(MilaLia.Core.Shared.BdItem.Inventario, "UPDATE I_Configuracao SET Fk_Ano=" & pkAno & " WHERE Pk_Configuaracao=1", SQL.EmptyParam)
         End If
 
     End Sub
@@ -120,18 +120,18 @@ Friend Class DatabaseUpdate2015005
     Public Sub CorrigeClassificacoes()
         ' Clearing Bem leaves Classificacao as Classe plus Tipo alone: '105' + '02'.
         Dim query = "UPDATE I_ClassificacaoInventario SET Bem='',Classificacao='10502' WHERE Pk_ClassificacaoInventario=380 AND classe='105' AND tipo='02'"
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
 
         ' SQL Server reads Tipo in the SET list as its old value, so the new code is built
         ' from the literal '03' rather than from Tipo.
         query = "UPDATE I_ClassificacaoInventario SET Tipo='03',Classificacao=Classe+'03'+Bem WHERE Pk_ClassificacaoInventario>=388 AND Pk_ClassificacaoInventario<=408 AND classe='105'"
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
 
         query = "UPDATE I_ClassificacaoInventario SET Tipo='04',Classificacao=Classe+'04'+Bem WHERE Pk_ClassificacaoInventario>=409 AND Pk_ClassificacaoInventario<=424 AND classe='105'"
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
 
         query = "UPDATE I_ClassificacaoInventario SET Tipo='05',Classificacao=Classe+'05'+Bem WHERE Pk_ClassificacaoInventario>=425 AND Pk_ClassificacaoInventario<=434 AND classe='105'"
-        SQL.X(InovarMais.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
+        SQL.X(MilaLia.Core.Shared.BdItem.Inventario, query, SQL.EmptyParam)
     End Sub
 
 

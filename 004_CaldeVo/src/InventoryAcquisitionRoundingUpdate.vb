@@ -1,12 +1,12 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 
 Friend Class InventoryAcquisitionRoundingUpdate
 	Inherits CIBEHelper
     Implements IUpdateBD
 
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
 

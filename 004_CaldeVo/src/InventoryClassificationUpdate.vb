@@ -1,13 +1,13 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 Friend Class InventoryClassificationUpdate
     Inherits CIBEHelper
     Implements IUpdateBD
 
 
     Private LogVersao As String = "Atualizacao 2015.031"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -27,6 +27,6 @@ Friend Class InventoryClassificationUpdate
         ' Overwrites ClassificacaoFuncional on every item dated in the given year or later. Rows
         ' with a NULL Data are skipped, because YEAR(NULL) is NULL and the comparison fails.
         SQL = "UPDATE I_Inventario SET ClassificacaoFuncional='0.9.5', modifiedon=GETDATE(),ModifiedBy=@ut WHERE YEAR(Data)>=2021"
-        InovarMais.Core.SQL.X([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("ut", LogVersao))
+        MilaLia.Core.SQL.X([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("ut", LogVersao))
     End Sub
 End Class

@@ -1,13 +1,13 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 
 Friend Class InventoryRdfAndNotificationsUpdate
 	Inherits CIBEHelper
     Implements IUpdateBD
 
     Private LogVersao As String = "Atualizacao 2015.023"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String

@@ -1,4 +1,4 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 
 ''' <summary>
 ''' Adds the maintenance plan, intervention and occurrence tables, then seeds the I_Estado codes.
@@ -9,9 +9,9 @@ Friend Class MaintenancePlanSchemaUpdate
 
 
     Private LogVersao As String = "Atualizacao 2015.029"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -137,6 +137,6 @@ Friend Class MaintenancePlanSchemaUpdate
     Private Sub CriaRegisto(ByVal Sigla As String, ByVal Descricao As String)
         Dim SQL As String
         SQL = "INSERT INTO I_Estado (Sigla,Descricao,CreatedOn,CreatedBy,ModifiedOn,ModifiedBy) VALUES (@sigla,@descricao,GETDATE(),@ut,GETDATE(),@ut)"
-        InovarMais.Core.SQL.X([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("sigla", Sigla), InovarMais.Core.SQL.Parameter("descricao", Descricao), InovarMais.Core.SQL.Parameter("ut", LogVersao))
+        MilaLia.Core.SQL.X([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("sigla", Sigla), MilaLia.Core.SQL.Parameter("descricao", Descricao), MilaLia.Core.SQL.Parameter("ut", LogVersao))
     End Sub
 End Class

@@ -1,13 +1,13 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 Friend Class StateCodesUpdate
     Inherits CIBEHelper
     Implements IUpdateBD
 
 
     Private LogVersao As String = "Atualizacao 2015.030"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -25,13 +25,13 @@ Friend Class StateCodesUpdate
     Public Overrides Sub ChildRun(pkEscola As Integer)
         Dim SQL As String
         SQL = "UPDATE I_Estado SET Descricao='Não resolvido', modifiedon=GETDATE(),ModifiedBy=@ut WHERE Sigla='NR'"
-        InovarMais.Core.SQL.X([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("ut", LogVersao))
+        MilaLia.Core.SQL.X([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("ut", LogVersao))
         ' These two statements swap the codes of Resolvido and Reencaminhado and must run in this
         ' order. After the first one, both rows hold 'R', and only the Descricao filter keeps them
         ' apart. Rows whose description changed are not swapped, and a rerun matches no row.
         SQL = "UPDATE I_Estado SET Sigla='R', modifiedon=GETDATE(),ModifiedBy=@ut WHERE Sigla='RE' AND Descricao='Resolvido'"
-        InovarMais.Core.SQL.X([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("ut", LogVersao))
+        MilaLia.Core.SQL.X([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("ut", LogVersao))
         SQL = "UPDATE I_Estado SET Sigla='RE', modifiedon=GETDATE(),ModifiedBy=@ut WHERE Sigla='R' AND Descricao='Reencaminhado'"
-        InovarMais.Core.SQL.X([Shared].BdItem.Inventario, SQL, InovarMais.Core.SQL.Parameter("ut", LogVersao))
+        MilaLia.Core.SQL.X([Shared].BdItem.Inventario, SQL, MilaLia.Core.SQL.Parameter("ut", LogVersao))
     End Sub
 End Class

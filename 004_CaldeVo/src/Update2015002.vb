@@ -1,7 +1,7 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.SQL
-Imports InovarMais.Core.Extensions.Data
-Imports InovarMais.Core.Extensions.Collections
+Imports MilaLia.Core
+Imports MilaLia.Core.SQL
+Imports MilaLia.Core.Extensions.Data
+Imports MilaLia.Core.Extensions.Collections
 
 ''' <summary>
 ''' Backfills an "Aquisição" amortization row for every asset that has none, taking useful life and
@@ -44,7 +44,7 @@ Friend Class Update2015002
 
 
         Dim sql As String = "SELECT VidaUtil,TaxaAmortizacao,Pk_ClassificacaoInventario FROM I_ClassificacaoInventario"
-        Dim dt As DataTable = Q(Inovarmais.Core.Shared.BdItem.Inventario, sql, EmptyParam)
+        Dim dt As DataTable = Q(MilaLia.Core.Shared.BdItem.Inventario, sql, EmptyParam)
         For Each dr As DataRow In dt.Rows
             Dim VidaUtil As Integer = dr.Try("VidaUtil", 0)
             Dim TaxaAmortizacao As Double = dr.Try("TaxaAmortizacao", 0.0)
@@ -62,7 +62,7 @@ Friend Class Update2015002
     Public Function DevDcIdsInvAmortizacoes() As System.Collections.Generic.Dictionary(Of Integer, Integer)
         Dim dc As New Dictionary(Of Integer, Integer)
         Dim sql As String = "SELECT Pk_AmortizacaoInventario,Fk_Iventario FROM I_AmortizacaoInventario"
-        Dim dt As DataTable = Q(Inovarmais.Core.Shared.BdItem.Inventario, sql, EmptyParam)
+        Dim dt As DataTable = Q(MilaLia.Core.Shared.BdItem.Inventario, sql, EmptyParam)
         For Each dr As DataRow In dt.Rows
 
             Dim Pk As Integer = dr.Try("Pk_AmortizacaoInventario", 0)
@@ -108,7 +108,7 @@ Friend Class Update2015002
         sql &= " Left Outer Join I_AmortizacaoInventario on I_AmortizacaoInventario.Fk_Iventario=I_Inventario.Pk_Inventario"
         sql &= " WHERE I_AmortizacaoInventario.Fk_Iventario IS NULL"
 
-        Dim dt As DataTable = Q(Inovarmais.Core.Shared.BdItem.Inventario, sql, EmptyParam)
+        Dim dt As DataTable = Q(MilaLia.Core.Shared.BdItem.Inventario, sql, EmptyParam)
         Dim DataAmortPorOmissao As New DateTime(1900, 1, 1)
         For Each dr As DataRow In dt.Rows
 

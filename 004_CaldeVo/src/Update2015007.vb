@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.SQL
+Imports MilaLia.Core
+Imports MilaLia.Core.SQL
 
 ''' <summary>
 ''' Adds two free-text asset columns, creates I_CentroCustos, and rewrites the old dotted accounting
@@ -10,7 +10,7 @@ Friend Class Update2015007
     Implements IUpdateBD
 
 
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
             Return [Shared].BdItem.Inventario
         End Get

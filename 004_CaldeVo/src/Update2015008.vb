@@ -1,10 +1,10 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 
 Friend Class Update2015008
     Inherits CIBEHelper
     Implements IUpdateBD
 
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
             Return [Shared].BdItem.Inventario
         End Get

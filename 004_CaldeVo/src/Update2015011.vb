@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.SQL
+Imports MilaLia.Core
+Imports MilaLia.Core.SQL
 
 ''' <summary>
 ''' Adds write-off reasons: the I_MotivoAbate table, a reason column on write-offs, and six default

@@ -1,7 +1,7 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.SQL
-Imports InovarMais.Core.Extensions
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core
+Imports MilaLia.Core.SQL
+Imports MilaLia.Core.Extensions
+Imports MilaLia.Core.Extensions.Data
 ''' <summary>
 ''' Seeds I_ClassificacaoInventario from the embedded Class_bens_imoveis.tsv, inserting only
 ''' classifications not yet present.

@@ -1,4 +1,4 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 
 Friend Class Update2015014
     Inherits CIBEHelper

@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.SQL
+Imports MilaLia.Core
+Imports MilaLia.Core.SQL
 
 Friend Class Update2015015
     Inherits CIBEHelper

@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.SQL
+Imports MilaLia.Core
+Imports MilaLia.Core.SQL
 
 ''' <summary>
 ''' Snapshots the cost centres into I_CentroCustosInicial and replicates them for each school year.

@@ -1,4 +1,4 @@
-Imports InovarMais.Core
+Imports MilaLia.Core
 
 ''' <summary>
 ''' Adds the EPointContab text column to I_Configuracao.

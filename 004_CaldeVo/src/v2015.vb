@@ -1,8 +1,8 @@
 Imports Microsoft.VisualBasic
 Imports System.Data.SqlClient
-Imports InovarMais.Core.SQL
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core.SQL
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
 
 ''' <summary>
 ''' Renames or recodes fixed rows of I_ClassificacaoInventario, each picked by its Classe, Tipo
@@ -17,9 +17,9 @@ Friend Class InventoryClassificationFix2015003
     ''' All the writes in this class go to the Inventario database, which matches the database
     ''' this step reports.
     ''' </summary>
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
 
@@ -53,135 +53,135 @@ Friend Class InventoryClassificationFix2015003
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Paquímetros', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='104' AND Tipo='02' AND Bem='07'"
         ' No Try surrounds these calls, so an exception from X leaves this method. Statements
         ' already run keep their changes.
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Rádioteodolitos', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='104' AND Tipo='05' AND Bem='20'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Tonómetro', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='105' AND Tipo='01' AND Bem='40'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Oboés', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='106' AND Tipo='04' AND Bem='41'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         ' Bem changes from 08 to 99, so a second run no longer matches this row and changes
         ' nothing. The new Classificacao agrees with the new codes: Classe 107, Tipo 03 and
         ' Bem 99 give 1070399.
         q = "UPDATE I_ClassificacaoInventario SET Bem='99',Classificacao='1070399', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='107' AND Tipo='03' AND Bem='08'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Plataformas', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='108' AND Tipo='01' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         ' This works like the 107/03 row. Bem moves from 02 to 99, and Classificacao becomes
         ' 108, 06 and 99 joined, which is 1080699. After one run the WHERE no longer matches.
         q = "UPDATE I_ClassificacaoInventario SET Bem='99',Classificacao='1080699', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='108' AND Tipo='06' AND Bem='02'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Formação de folha de papel', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='07' AND Bem='04'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Máquinas para fabrico de explosivos e outros produtos químicos', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='10' AND Bem='04'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Máquinas para refinação de petróleo', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='10' AND Bem='05'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Máquinas e aparelhos de uso especifico sujeitos a ambiente corrosivo', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='10' AND Bem='06'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         ' An empty Bem selects the row for Tipo 16 itself, not an individual asset. The LIKE
         ' narrows it further, so only a row already named starting with 'Máquinas' is renamed,
         ' and a rerun simply writes the same text again.
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Máquinas-ferramentas:', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='16' AND Bem='' AND Designacao LIKE 'Máquinas%'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Gruas e paus de carga', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='20' AND Bem='06'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Corta-forragens', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='21' AND Bem='07'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Máquinas alternativas a vapor', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='24' AND Bem='01'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Motores para fins industriais e similares', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='110' AND Tipo='24' AND Bem='02'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Salva-vidas', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='112' AND Tipo='02' AND Bem='06'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Calçado', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='113' AND Tipo='04' AND Bem='01'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Vestuário', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='113' AND Tipo='04' AND Bem='02'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         ' This targets the row with an empty Bem. Once Bem is set to 01 the row stops
         ' matching, so the statement only ever acts on the first run.
         q = "UPDATE I_ClassificacaoInventario SET Bem='01',Classificacao='1030501', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='113' AND Tipo='05' AND Bem=''"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Aparelhos de verificação', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='115' AND Tipo='06' AND Bem='01'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Transportadora aérea com ou sem motor', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='116' AND Tipo='01' AND Bem='40'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1301 até 1600', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='01' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1601 até 1800', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='01' AND Bem='04'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1801 a 2000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='01' AND Bem='05'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 a 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='02' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 a 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='03' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 a 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='04' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='06' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='07' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Mais de 51 até 250', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='08' AND Bem='02'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 251 a 750', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='201' AND Tipo='08' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='202' AND Tipo='01' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='202' AND Tipo='02' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='202' AND Tipo='03' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='202' AND Tipo='04' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='202' AND Tipo='05' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='202' AND Tipo='06' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='202' AND Tipo='07' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1301 até 1600', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='01' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1601 até 1800', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='01' AND Bem='04'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1801 a 2000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='01' AND Bem='05'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='02' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='03' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='04' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='05' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='06' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='07' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Mais de 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='07' AND Bem='04'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='Sem cilindrada', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='203' AND Tipo='07' AND Bem='05'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1301 até 1600', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='01' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1601 até 1800', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='01' AND Bem='04'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 1801 a 2000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='01' AND Bem='05'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='02' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='03' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='04' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='05' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='06' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 2001 até 3000', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='07' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
         q = "UPDATE I_ClassificacaoInventario SET Designacao='De 251 até 750', ModifiedOn=GETDATE(), ModifiedBy='ATUALIZAÇÃO INOVAR' WHERE Classe='204' AND Tipo='08' AND Bem='03'"
-        X(InovarMais.Core.Shared.BdItem.Inventario, q, EmptyParam)
+        X(MilaLia.Core.Shared.BdItem.Inventario, q, EmptyParam)
     End Sub
 End Class
 
@@ -200,9 +200,9 @@ Friend Class LabelFontSizeUpdate2015028
     ''' user edits.
     ''' </summary>
     Private LogVersao As String = "Atualizacao 2015.028"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -227,7 +227,7 @@ Friend Class LabelFontSizeUpdate2015028
             ' There is no WHERE, so every label configuration row gets 5.67. Running this step
             ' again would overwrite any size changed in the meantime. ModifiedBy is set to the
             ' fixed LogVersao text.
-            X(InovarMais.Core.Shared.BdItem.Inventario, "UPDATE I_ConfigEtiquetas SET TamanhoLetraPt=5.67, ModifiedOn=GETDATE(), ModifiedBy='" & LogVersao & "'", EmptyParam)
+            X(MilaLia.Core.Shared.BdItem.Inventario, "UPDATE I_ConfigEtiquetas SET TamanhoLetraPt=5.67, ModifiedOn=GETDATE(), ModifiedBy='" & LogVersao & "'", EmptyParam)
         Catch ex As Exception
 
         End Try
@@ -245,9 +245,9 @@ Friend Class CompanyNifUpdate2015027
 
 
     Private LogVersao As String = "Atualizacao 2015.027"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -272,7 +272,7 @@ Friend Class CompanyNifUpdate2015027
             Dim q = "select NIF from d_escola"
             ' This reads from the Core database but writes to Inventario, so both must be
             ' reachable when the step runs.
-            Dim dt = InovarMais.Core.SQL.Q(InovarMais.Core.Shared.BdItem.Core, q, EmptyParam)
+            Dim dt = MilaLia.Core.SQL.Q(MilaLia.Core.Shared.BdItem.Core, q, EmptyParam)
             ' If d_escola has no rows, the step stops here. The new NIF column stays as
             ' CriaCampo left it.
             If (dt.Rows.Count = 0) Then
@@ -284,7 +284,7 @@ Friend Class CompanyNifUpdate2015027
             Dim nif = dt.Rows(0).Try(Of String)("NIF", "")
             ' There is no WHERE, so every I_Configuracao row gets the same NIF. The value goes
             ' in as a parameter, not concatenated text.
-            X(InovarMais.Core.Shared.BdItem.Inventario, "UPDATE I_Configuracao SET NIF=@nif ", Parameter("nif", nif))
+            X(MilaLia.Core.Shared.BdItem.Inventario, "UPDATE I_Configuracao SET NIF=@nif ", Parameter("nif", nif))
         Catch ex As Exception
 
         End Try
@@ -298,9 +298,9 @@ Friend Class LabelLocalVisibilityUpdate2015037
 
 
     Private LogVersao As String = "Atualizacao 2015.037"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -327,9 +327,9 @@ Friend Class LabelLogoSpacingUpdate2015036
 
 
     Private LogVersao As String = "Atualizacao 2015.036"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -367,9 +367,9 @@ Friend Class ActivityRecordsUpdate2015035
     ''' inserts.
     ''' </summary>
     Private LogVersao As String = "Atualizacao 2015.035"
-    Public ReadOnly Property Database As InovarMais.Core.Shared.BdItem Implements IUpdateBD.Database
+    Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
         Get
-            Return InovarMais.Core.Shared.BdItem.Inventario
+            Return MilaLia.Core.Shared.BdItem.Inventario
         End Get
     End Property
     Public Overrides Function Version() As String
@@ -419,7 +419,7 @@ Friend Class ActivityRecordsUpdate2015035
         ' TOP 1 is used because any existing row with this Actividade is enough to skip the
         ' insert. If there are duplicate rows, that does not matter here.
         Dim query = "SELECT TOP 1 Pk_Actividades FROM I_Actividade WHERE Actividade=@ativ"
-        Dim dtAct = Q(InovarMais.Core.Shared.BdItem.Inventario, query, Parameter("ativ", numAtividade))
+        Dim dtAct = Q(MilaLia.Core.Shared.BdItem.Inventario, query, Parameter("ativ", numAtividade))
         If (dtAct.Rows.Count = 0) Then
             Return 0
         End If
@@ -441,7 +441,7 @@ Friend Class ActivityRecordsUpdate2015035
         ' I_Actividade gets its table default. CreatedBy and ModifiedBy both get the LogVersao
         ' text.
         Dim qInsertAtividade = "INSERT INTO I_Actividade (Actividade, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) VALUES (@ativ, GETDATE(), @ut, GETDATE(), @ut)"
-        X(InovarMais.Core.Shared.BdItem.Inventario, qInsertAtividade, Parameter("ativ", numAtividade), Parameter("ut", utilizadorLOG))
+        X(MilaLia.Core.Shared.BdItem.Inventario, qInsertAtividade, Parameter("ativ", numAtividade), Parameter("ut", utilizadorLOG))
 
     End Sub
 End Class

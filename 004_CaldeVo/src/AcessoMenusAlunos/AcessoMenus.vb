@@ -1,5 +1,5 @@
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
 Imports System.Data.SqlClient
 Imports CaldeVo.DAL
 Imports System.Configuration
@@ -20,7 +20,7 @@ Public Class AcessoMenus
         Dim sql As String = "SELECT DISTINCT Pk_PerfilDaAplicacao IdPerfil, PerfilDaAplicacao.Nome " & _
                        " From Aplicacao INNER JOIN PerfilDaAplicacao ON Aplicacao.PK_Aplicacao = PerfilDaAplicacao.FK_Aplicacao " & _
                        " Where ({ fn UCASE(Aplicacao.Nome) } = @nomeApp) "
-        Dim dt As DataTable = InovarMais.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("nomeApp", nomeApp))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("nomeApp", nomeApp))
 
         For Each dr As DataRow In dt.Rows
             Dim idPerfil As Integer = dr.Try("IdPerfil", 0)
@@ -147,7 +147,7 @@ Public Class AcessoMenus
                        " From Aplicacao INNER JOIN PerfilDaAplicacao ON Aplicacao.PK_Aplicacao = PerfilDaAplicacao.FK_Aplicacao " & _
                        " Where ({ fn UCASE(Aplicacao.Nome) } = @nomeApp  and { fn UCASE (PerfilDaAplicacao.Nome) } = @nomePerfil " & _
                        " and PerfilDaAplicacao.PK_PerfilDaAplicacao<> @idPerfil ) "
-        Dim dt As DataTable = InovarMais.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("nomeApp", nomeApp), InovarMais.Core.SQL.Parameter("nomePerfil", nomePerfil), InovarMais.Core.SQL.Parameter("idPerfil", idPerfil))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("nomeApp", nomeApp), MilaLia.Core.SQL.Parameter("nomePerfil", nomePerfil), MilaLia.Core.SQL.Parameter("idPerfil", idPerfil))
 
         Return dt.Rows.Count > 0
     End Function
@@ -163,7 +163,7 @@ Public Class AcessoMenus
             Dim sql As String = "SELECT PK_Aplicacao " & _
                            " From Aplicacao " & _
                            " Where ({ fn UCASE(Nome) } = @nomeApp ) "
-            Dim dt As DataTable = InovarMais.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("nomeApp", nomeApp))
+            Dim dt As DataTable = MilaLia.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("nomeApp", nomeApp))
 
             If dt.Rows.Count = 0 Then
                 Return False
@@ -179,7 +179,7 @@ Public Class AcessoMenus
         Try
 
             Dim sql As String = "insert into PerfilDaAplicacao (Nome,FK_Aplicacao) values(@nomePerfil, @PK_Aplicacao) "
-            InovarMais.Core.SQL.X(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("nomePerfil", nomePerfil), InovarMais.Core.SQL.Parameter("PK_Aplicacao", PK_Aplicacao))
+            MilaLia.Core.SQL.X(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("nomePerfil", nomePerfil), MilaLia.Core.SQL.Parameter("PK_Aplicacao", PK_Aplicacao))
 
             Return True
         Catch ex As Exception
@@ -194,7 +194,7 @@ Public Class AcessoMenus
         Try
 
             Dim sql As String = "update PerfilDaAplicacao set Nome=@nomePerfil where PK_PerfilDaAplicacao=@idPerfil "
-            InovarMais.Core.SQL.X(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("nomePerfil", nomePerfil), InovarMais.Core.SQL.Parameter("idPerfil", idPerfil))
+            MilaLia.Core.SQL.X(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("nomePerfil", nomePerfil), MilaLia.Core.SQL.Parameter("idPerfil", idPerfil))
 
             Return True
         Catch ex As Exception
@@ -214,7 +214,7 @@ Public Class AcessoMenus
         Sql += "INNER JOIN Aplicacao ON PerfilDaAplicacao.FK_Aplicacao = Aplicacao.PK_Aplicacao "
         Sql += "WHERE ({ fn UCASE(Aplicacao.Nome) } = 'CIBE') AND ({ fn UCASE(PerfilDaAplicacao.Nome) } = @nomeperfil ) "
 
-        Dim dt As DataTable = InovarMais.Core.SQL.Q(ConStr, Sql, InovarMais.Core.SQL.Parameter("nomeperfil", UCase(nomeperfil)))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(ConStr, Sql, MilaLia.Core.SQL.Parameter("nomeperfil", UCase(nomeperfil)))
 
         If (dt.Rows.Count > 0) Then Return True Else Return False
     End Function
@@ -229,9 +229,9 @@ Public Class AcessoMenus
 
             Dim ConStr As String = ConfigurationManager.AppSettings("ConexaoUtilizadores")
             Dim SQL As String = "delete from UtilizadorNoPerfil WHERE FK_PerfilDaAplicacao = @idPerfil "
-            InovarMais.Core.SQL.X(InovarMais.Core.[Shared].BdItem.Cibe, SQL, InovarMais.Core.SQL.Parameter("idPerfil", idPerfil))
+            MilaLia.Core.SQL.X(MilaLia.Core.[Shared].BdItem.Cibe, SQL, MilaLia.Core.SQL.Parameter("idPerfil", idPerfil))
             SQL = "delete from PerfilDaAplicacao where PK_PerfilDaAplicacao=@idPerfil "
-            InovarMais.Core.SQL.X(ConStr, SQL, InovarMais.Core.SQL.Parameter("idPerfil", idPerfil))
+            MilaLia.Core.SQL.X(ConStr, SQL, MilaLia.Core.SQL.Parameter("idPerfil", idPerfil))
 
             Return True
         Catch ex As Exception
@@ -246,7 +246,7 @@ Public Class AcessoMenus
         Dim sql As String = "SELECT DISTINCT Nome " & _
                       " From PerfilDaAplicacao " & _
                       " Where PK_PerfilDaAplicacao=@idPerfil "
-        Dim dt As DataTable = InovarMais.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("idPerfil", idPerfil))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("idPerfil", idPerfil))
 
         If dt.Rows.Count = 0 Then
             Return ""
@@ -266,7 +266,7 @@ Public Class AcessoMenus
                       " From Aplicacao INNER JOIN PerfilDaAplicacao ON Aplicacao.PK_Aplicacao = PerfilDaAplicacao.FK_Aplicacao " & _
                       " INNER JOIN UtilizadorNoPerfil ON UtilizadorNoPerfil.FK_PerfilDaAplicacao=PerfilDaAplicacao.PK_PerfilDaAplicacao " & _
                       " Where ({ fn UCASE(Aplicacao.Nome) } = @nomeApp and FK_Utilizador=@PK_Utilizador )"
-        Dim dt As DataTable = InovarMais.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("nomeApp", nomeApp), InovarMais.Core.SQL.Parameter("PK_Utilizador", PK_Utilizador))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("nomeApp", nomeApp), MilaLia.Core.SQL.Parameter("PK_Utilizador", PK_Utilizador))
 
         For Each dr As DataRow In dt.Rows
             Dim nomePerfil As String = dr.Try("Nome")
@@ -288,7 +288,7 @@ Public Class AcessoMenus
                        " From Aplicacao INNER JOIN PerfilDaAplicacao ON Aplicacao.PK_Aplicacao = PerfilDaAplicacao.FK_Aplicacao " & _
                        " INNER JOIN UtilizadorNoPerfil ON UtilizadorNoPerfil.FK_PerfilDaAplicacao=PerfilDaAplicacao.PK_PerfilDaAplicacao " & _
                        " Where ({ fn UCASE(Aplicacao.Nome) } = @nomeApp and FK_Utilizador=@PK_Utilizador )"
-        Dim dt As DataTable = InovarMais.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("nomeApp", nomeApp), InovarMais.Core.SQL.Parameter("PK_Utilizador", PK_Utilizador))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("nomeApp", nomeApp), MilaLia.Core.SQL.Parameter("PK_Utilizador", PK_Utilizador))
 
         For Each dr As DataRow In dt.Rows
             Dim PK_PerfilDaAplicacao As Integer = dr.Try("FK_PerfilDaAplicacao", 0)
@@ -324,7 +324,7 @@ Public Class AcessoMenus
                       " INNER JOIN UtilizadorNoPerfil ON UtilizadorNoPerfil.FK_PerfilDaAplicacao=PerfilDaAplicacao.PK_PerfilDaAplicacao " &
                       " Where ({ fn UCASE(Aplicacao.Nome) } = 'CIBE' AND FK_Utilizador IN " + UtilService.BuildIN(lst, "") & ")"
 
-            Dim dt As DataTable = InovarMais.Core.SQL.Q(ConStr, sql, InovarMais.Core.SQL.EmptyParam)
+            Dim dt As DataTable = MilaLia.Core.SQL.Q(ConStr, sql, MilaLia.Core.SQL.EmptyParam)
 
             For Each dr As DataRow In dt.Rows
                 Dim idUtilizador As Integer = dr.Try("FK_Utilizador", 0)
@@ -355,7 +355,7 @@ Public Class AcessoMenus
         Dim sql As String = "SELECT DISTINCT PerfilDaAplicacao.Nome,PerfilDaAplicacao.PK_PerfilDaAplicacao " & _
                  " From Aplicacao INNER JOIN PerfilDaAplicacao ON Aplicacao.PK_Aplicacao = PerfilDaAplicacao.FK_Aplicacao " & _
                  " Where ({ fn UCASE(Aplicacao.Nome) } = @nomeApp AND PerfilDaAplicacao.Nome=@NomePerfil )"
-        Dim dt As DataTable = InovarMais.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, InovarMais.Core.SQL.Parameter("nomeApp", nomeApp), InovarMais.Core.SQL.Parameter("NomePerfil", NomePerfil))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), sql, MilaLia.Core.SQL.Parameter("nomeApp", nomeApp), MilaLia.Core.SQL.Parameter("NomePerfil", NomePerfil))
 
         If dt.Rows.Count = 0 Then
             Return 0
@@ -382,7 +382,7 @@ Public Class AcessoMenus
                                     " WHERE FK_Utilizador = @IdUtilizador and FK_PerfilDaAplicacao=@FK_PerfilDaAplicacao ) " & _
                                     " INSERT INTO UtilizadorNoPerfil (FK_Utilizador,FK_PerfilDaAplicacao) " & _
                                     " Values  (@IdUtilizador , @FK_PerfilDaAplicacao )"
-                InovarMais.Core.SQL.X(ConStr, SQL, InovarMais.Core.SQL.Parameter("IdUtilizador", IdUtilizador), InovarMais.Core.SQL.Parameter("FK_PerfilDaAplicacao", idPerfil))
+                MilaLia.Core.SQL.X(ConStr, SQL, MilaLia.Core.SQL.Parameter("IdUtilizador", IdUtilizador), MilaLia.Core.SQL.Parameter("FK_PerfilDaAplicacao", idPerfil))
 
             End If
         End If

@@ -3,8 +3,8 @@ Imports System.Data.SqlClient
 
 Imports SubSonic
 Imports InovarMais.DAL
-Imports InovarMais.Core.Extensions.Data
-Imports InovarMais.Core
+Imports MilaLia.Core.Extensions.Data
+Imports MilaLia.Core
 
 Namespace DAL
 

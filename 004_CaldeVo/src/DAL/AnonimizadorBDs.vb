@@ -1,7 +1,7 @@
 Imports System.Text
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions
+Imports MilaLia.Core.Extensions.Data
 
 Namespace DAL
 

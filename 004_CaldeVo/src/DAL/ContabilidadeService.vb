@@ -1,9 +1,9 @@
 Imports ContabilidadeDAL
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
-Imports InovarMais.Core
-Imports InovarMais.Core.Extensions.Data
-Imports InovarMais.Core.Shared
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
+Imports MilaLia.Core.Shared
 Imports SubSonic
 
 Namespace DAL

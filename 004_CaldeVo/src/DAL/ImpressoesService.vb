@@ -1,8 +1,8 @@
 Imports System.Collections.Generic
 Imports SubSonic
-Imports InovarMais.Core.Extensions
-Imports InovarMais.Core.Extensions.Collections
-Imports InovarMais.Core.Extensions.Data
+Imports MilaLia.Core.Extensions
+Imports MilaLia.Core.Extensions.Collections
+Imports MilaLia.Core.Extensions.Data
 
 Namespace DAL
 Public Class ImpressoesService

@@ -1,0 +1,3 @@
+-- Stand-in database functions for SQL Server built-ins that MariaDB lacks.
+CREATE FUNCTION GETDATE() RETURNS DATETIME RETURN NOW();
+CREATE FUNCTION LEN(s LONGTEXT) RETURNS INT RETURN CHAR_LENGTH(RTRIM(s));
