@@ -153,11 +153,11 @@ Public Class v02_versaoNewtonJSON
 
     Private Sub MudaVersao(path As String)
 
-        ' Arrumando no xml para mudar no dependentAssembly
-        Dim configSource = File.ReadAllText(path).Replace("assemblyBinding xmlns=""urn:schemas-microsoft-com:asm.v1""", "assemblyBinding")
+        ' dependentAssembly is looked up in the namespace of assemblyBinding, which the saved file keeps
+        Dim configSource = File.ReadAllText(path)
         Dim config = XDocument.Parse(configSource)
 
-        Dim dependentAssembly = config.Descendants("dependentAssembly").Descendants().FirstOrDefault(Function(x) x.@name = "Newtonsoft.Json")
+        Dim dependentAssembly = config.Descendants("{urn:schemas-microsoft-com:asm.v1}dependentAssembly").Descendants().FirstOrDefault(Function(x) x.@name = "Newtonsoft.Json")
 
         ' Atualiza o valor
         If (dependentAssembly IsNot Nothing) Then

@@ -820,7 +820,7 @@ namespace Amortizacoes.Services
                 }
 
                 // Closing row: rate 100, life 0, net 0, a charge equal to the remaining net, and
-                // accumulated set to Inv.ValorBruto. A last row with net 250 gives a charge of
+                // accumulated set to the row's gross. A last row with net 250 gives a charge of
                 // 250.
                 Amortizacao ParcialTotal = new Amortizacao(Inv.DataAmortizTotal.Value,
                                                                Bruto,
@@ -830,7 +830,7 @@ namespace Amortizacoes.Services
                                                                "",
                                                                "",
                                                                Valor,
-                                                               Inv.ValorBruto,
+                                                               Bruto,
                                                                "",
                                                                "Amort. valor total",
                                                                0);
