@@ -53,7 +53,8 @@ namespace galnevex.SingleSession
 
         public static string RenewToken(string token)
         {
-            return "";
+            var claims = ValidateToken(token);
+            return claims == null ? null : CreateToken(claims.IdUser, claims.Origin);
         }
 
         public class JsonWebTokenTimes
