@@ -8,7 +8,7 @@ Friend Class ActivityUpdate2015038
 
   Private LogVersao As String = "Atualizacao 2015.038"
 
-  Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Bd
+  Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
     Get
       Return [Shared].BdItem.InvMais
     End Get

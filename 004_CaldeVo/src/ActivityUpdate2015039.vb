@@ -8,7 +8,7 @@ Friend Class ActivityUpdate2015039
 
   Private LogVersao As String = "Atualizacao 2015.039"
 
-  Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Bd
+  Public ReadOnly Property Database As MilaLia.Core.Shared.BdItem Implements IUpdateBD.Database
     Get
       Return [Shared].BdItem.InvMais
     End Get

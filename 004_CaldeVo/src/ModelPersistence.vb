@@ -86,17 +86,17 @@ Public Class ModelPersistence
     End Sub
 
     Private Shared Function Exists(ByVal key As String) As Boolean
-        Dim t As Data.DataTable = SQL.Q(BdItem.Serwit, existsQuery.FormatWith(DataStoreName, PkField, key.EscapeToSql), SQL.EmptyParam)
+        Dim t As System.Data.DataTable = SQL.Q(BdItem.Serwit, existsQuery.FormatWith(DataStoreName, PkField, key.EscapeToSql), SQL.EmptyParam)
         Return t.FirstCell(Of Integer)(0) > 0
     End Function
 
     Private Shared Function IsFresherThan(ByVal key As String, ByVal validity As Date) As Boolean
-        Dim t As Data.DataTable = SQL.Q(BdItem.Serwit, tooOldQuery.FormatWith(DataStoreName, PkField, key.EscapeToSql, validity.To_yyyymmdd_ZeroPadded), SQL.EmptyParam)
+        Dim t As System.Data.DataTable = SQL.Q(BdItem.Serwit, tooOldQuery.FormatWith(DataStoreName, PkField, key.EscapeToSql, validity.To_yyyymmdd_ZeroPadded), SQL.EmptyParam)
         Return t.FirstCell(Of Integer)(0) > 0
     End Function
 
     Private Shared Function Load(ByVal key As String) As String
-        Dim t As Data.DataTable = SQL.Q(BdItem.Serwit, loadQuery.FormatWith(DataStoreName, PkField, key.EscapeToSql), SQL.EmptyParam)
+        Dim t As System.Data.DataTable = SQL.Q(BdItem.Serwit, loadQuery.FormatWith(DataStoreName, PkField, key.EscapeToSql), SQL.EmptyParam)
         ' With no row, an empty string is returned.
         Return t.FirstCell(Of String)("")
     End Function

@@ -390,7 +390,7 @@ Public Class ActualizacoesService
         ' The resource is split on CRLF only. Every line, including an empty last one, needs at
         ' least five ';'-separated fields, or partes(4) throws and no row from the file is
         ' inserted.
-        Dim linhas() As String = EmbeddedResourceLoader.LoadEmbeddedText("I_ClassificacaoInventario.txt").Split(New String() {vbCrLf}, StringSplitOptions.None)
+        Dim linhas() As String = EmbededResourceLoader.LoadEmbeddedText("I_ClassificacaoInventario.txt").Split(New String() {vbCrLf}, StringSplitOptions.None)
 
         ' Classe and Tipo carry forward the last non-empty value read, because child lines leave
         ' those fields blank.

@@ -9,11 +9,8 @@ Namespace DAL
 	''' <summary>
 	''' Strongly-typed collection for the I_ManutencaoInventario class.
 	''' </summary>
-	<Serializable()> _
 	Partial Public Class I_ManutencaoInventarioCollection
 		Inherits ActiveList(Of I_ManutencaoInventario, I_ManutencaoInventarioCollection)
-		Public Sub New()
-		End Sub
 
 	End Class
 
