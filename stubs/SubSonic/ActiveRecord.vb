@@ -119,7 +119,7 @@ Namespace SubSonic
         End Sub
 
         Private Sub Audit(columnName As String, value As Object)
-            If _schema.GetColumn(columnName) IsNot Nothing AndAlso Not (TypeOf value Is String AndAlso String.IsNullOrEmpty(value)) Then SetColumnValue(columnName, value)
+            If _schema.GetColumn(columnName) IsNot Nothing AndAlso Not String.IsNullOrEmpty(CStr(value)) Then SetColumnValue(columnName, value)
         End Sub
     End Class
 
