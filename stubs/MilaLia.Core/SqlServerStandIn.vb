@@ -12,7 +12,8 @@
 '  5. SELECT [DISTINCT] TOP n ...           -> SELECT [DISTINCT] ... LIMIT n
 '  6. IDENTITY / IDENTITY(s,i)              -> AUTO_INCREMENT (in CREATE/ALTER TABLE only)
 '  7. column types (in CREATE/ALTER TABLE only): VARCHAR(MAX)/NVARCHAR(MAX)/NTEXT -> LONGTEXT, IMAGE/VARBINARY(MAX) -> LONGBLOB,
-'     UNIQUEIDENTIFIER -> CHAR(36), MONEY -> DECIMAL(19,4)
+'     UNIQUEIDENTIFIER -> CHAR(36), MONEY -> DECIMAL(19,4), FLOAT -> DOUBLE (SQL Server's FLOAT has
+'     8 bytes), BIT -> BOOLEAN (read back as Boolean)
 '  8. ISNULL(a, b)                          -> IFNULL(a, b)
 '  9. SCOPE_IDENTITY() / @@IDENTITY         -> LAST_INSERT_ID()
 ' GETDATE() and LEN() are functions of the stand-in database (stubs/mariadb/functions.sql).
@@ -105,6 +106,8 @@ Namespace MilaLia.Core
             s = Regex.Replace(s, "\bVARBINARY\s*\(\s*MAX\s*\)|\bIMAGE\b(?=\s*(NULL|NOT|,|\)|$))", "LONGBLOB", Opt)
             s = Regex.Replace(s, "\bUNIQUEIDENTIFIER\b", "CHAR(36)", Opt)
             s = Regex.Replace(s, "\bMONEY\b", "DECIMAL(19,4)", Opt)
+            s = Regex.Replace(s, "\bFLOAT\b(?!\s*\()", "DOUBLE", Opt)
+            s = Regex.Replace(s, "\bBIT\b", "BOOLEAN", Opt)
             Return s
         End Function
 
