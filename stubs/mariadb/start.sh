@@ -3,6 +3,7 @@
 # folder, creates the database dbo and the user the connection strings name, and loads the schema
 # of 004_CaldeVo/db. Run it as root; it does nothing when the server already answers.
 set -e
+export PATH="$PATH:/usr/sbin:/sbin"
 here="$(cd "$(dirname "$0")" && pwd)"
 root="$(cd "$here/../.." && pwd)"
 data="${STANDIN_DB_DATA:-/tmp/standin-mariadb}"
