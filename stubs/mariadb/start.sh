@@ -1,7 +1,8 @@
 #!/bin/bash
 # Starts the SQL Server stand-in (MariaDB, settings in my.cnf) on 127.0.0.1:3306 with its own data
 # folder, creates the database dbo and the user the connection strings name, and loads the schema
-# of 004_CaldeVo/db. Run it as root; it does nothing when the server already answers.
+# of 004_CaldeVo/db. Run it as root; it starts the server only when none answers, and always
+# recreates the database dbo.
 set -e
 export PATH="$PATH:/usr/sbin:/sbin"
 here="$(cd "$(dirname "$0")" && pwd)"
