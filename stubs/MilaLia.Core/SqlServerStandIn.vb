@@ -100,7 +100,7 @@ Namespace MilaLia.Core
 
         Private Function DdlTypes(s As String) As String
             ' 6
-            s = Regex.Replace(s, "\bIDENTITY\s*(\(\s*\d+\s*,\s*\d+\s*\))?(?=\s*(NOT\s+NULL|NULL|PRIMARY|,|\)|$))", "AUTO_INCREMENT", Opt)
+            s = Regex.Replace(s, "\bIDENTITY(\s*\(\s*\d+\s*,\s*\d+\s*\))?(?=\s*(NOT\s+NULL|NULL|PRIMARY|,|\)|$))", "AUTO_INCREMENT", Opt)
             ' 7
             s = Regex.Replace(s, "\bN?VARCHAR\s*\(\s*MAX\s*\)|\bNTEXT\b", "LONGTEXT", Opt)
             s = Regex.Replace(s, "\bVARBINARY\s*\(\s*MAX\s*\)|\bIMAGE\b(?=\s*(NULL|NOT|,|\)|$))", "LONGBLOB", Opt)
