@@ -16,6 +16,12 @@
 '     8 bytes), BIT -> BOOLEAN (read back as Boolean)
 '  8. ISNULL(a, b)                          -> IFNULL(a, b)
 '  9. SCOPE_IDENTITY() / @@IDENTITY         -> LAST_INSERT_ID()
+' 10. CONVERT(DATETIME, x, 103|105)         -> STR_TO_DATE(x read as dd-mm-yyyy [hh:mi:ss], any of / . - between)
+' 11. a + 'b' + c (strings, columns, @vars) -> a || 'b' || c (concatenation; numeric + of two columns is not told apart)
+' 12. statements of one batch with no ';' between them: ) INSERT|UPDATE|DELETE|ALTER|CREATE -> ); ...
+' 13. EXEC proc [args]                      -> CALL proc(args)
+' 14. in CREATE/ALTER TABLE, before 6 and 7: [col] [type] -> [col] type; COLLATE SQL_..., CLUSTERED,
+'     [TEXTIMAGE_]ON [PRIMARY] -> dropped
 ' GETDATE() and LEN() are functions of the stand-in database (stubs/mariadb/functions.sql).
 Imports System.Text.RegularExpressions
 Imports MySqlConnector
@@ -95,10 +101,22 @@ Namespace MilaLia.Core
             s = Regex.Replace(s, "\bISNULL\s*\(", "IFNULL(", Opt)
             ' 9
             s = Regex.Replace(s, "SCOPE_IDENTITY\s*\(\s*\)|@@IDENTITY\b", "LAST_INSERT_ID()", Opt)
+            ' 10
+            s = Regex.Replace(s, "\bCONVERT\s*\(\s*DATETIME\s*,\s*(?<e>'[^']*'|[^,()]+?)\s*,\s*10[35]\s*\)", "STR_TO_DATE(REPLACE(REPLACE(${e}, '/', '-'), '.', '-'), '%d-%m-%Y %H:%i:%s')", Opt)
+            ' 11
+            Const op = "(?<o>'(?:[^']|'')*'|@\w+|(?:\[\w+\]|[a-z_]\w*)(?:\.(?:\[\w+\]|[a-z_]\w*))*(?!\s*\())"
+            s = Regex.Replace(s, op & "(?:\s*\+\s*" & op & ")+|'(?:[^']|'')*'", Function(x) If(x.Groups("o").Captures.Count > 1, String.Join(" || ", x.Groups("o").Captures.Cast(Of Capture)), x.Value), Opt)
+            ' 12
+            s = Regex.Replace(s, "\)\s+(?=(INSERT|UPDATE|DELETE|ALTER|CREATE)\s)", "); ", Opt)
+            ' 13
+            s = Regex.Replace(s, "^\s*EXEC(UTE)?\s+(?<p>[\w\.\[\]]+)(?<a>\s+[^;]*?)?\s*;?\s*$", "CALL ${p}(${a})", Opt)
             Return s
         End Function
 
         Private Function DdlTypes(s As String) As String
+            ' 14
+            s = Regex.Replace(s, "(?<=\]\s+)\[(\w+)\]", "$1", Opt)
+            s = Regex.Replace(s, "\s+COLLATE\s+SQL_\w+|\b(NON)?CLUSTERED\b|\b(TEXTIMAGE_)?ON\s+\[PRIMARY\]", "", Opt)
             ' 6
             s = Regex.Replace(s, "\bIDENTITY(\s*\(\s*\d+\s*,\s*\d+\s*\))?(?=\s*(NOT\s+NULL|NULL|PRIMARY|,|\)|$))", "AUTO_INCREMENT", Opt)
             ' 7
