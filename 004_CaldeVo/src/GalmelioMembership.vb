@@ -156,7 +156,7 @@ Public Class GalmelioMembership
         dt = SQL.Q(ConfigurationManager.AppSettings("ConexaoUtilizadores"), "SELECT * FROM UtilizadorNoPerfil where FK_Utilizador=@PK_Utilizador", SQL.Parameter("PK_Utilizador", PK_Utilizador))
 
         For Each dr As DataRow In dt.Rows
-            dic(CInt(dr("PK_Utilizador"))) = CInt(dr("FK_PerfilDaAplicacao"))
+            dic(CInt(dr("PK_UtilizadorNoPerfil"))) = CInt(dr("FK_PerfilDaAplicacao"))
         Next
         Return dic
     End Function
@@ -189,6 +189,11 @@ Public Class GalmelioMembership
         Return dic
     End Function
     Public Shared Sub AtribuirPerfisUtilizadoresAplicacao(ByVal NomeApp As String, ByVal PK_Utilizador As Integer)
+        Dim query = "INSERT INTO UtilizadorNoPerfil (FK_Utilizador,FK_PerfilDaAplicacao) SELECT @PK_Utilizador, PerfilDaAplicacao.PK_PerfilDaAplicacao " + _
+                "From Aplicacao INNER JOIN PerfilDaAplicacao ON Aplicacao.PK_Aplicacao = PerfilDaAplicacao.FK_Aplicacao " + _
+                " Where ({ fn UCASE(Aplicacao.Nome) } = @NomeApp and PerfilDaAplicacao.PK_PerfilDaAplicacao NOT IN (SELECT FK_PerfilDaAplicacao FROM UtilizadorNoPerfil WHERE FK_Utilizador=@PK_Utilizador))"
+
+        SQL.X(ConfigurationManager.AppSettings("ConexaoUtilizadores"), query, SQL.Parameter("NomeApp", NomeApp), SQL.Parameter("PK_Utilizador", PK_Utilizador))
     End Sub
 
     Public Shared Sub UpdateNome(ByVal PK_Utilizador As Integer, ByVal nome As String)
