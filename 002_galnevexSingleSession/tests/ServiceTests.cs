@@ -24,5 +24,19 @@ namespace galnevex.SingleSession.Tests
             new Service();
             Assert.Empty(Columns());
         }
+
+        [Fact]
+        public void PasswordIsAskedUnlessTheUserHasAnAdministrativeProfile()
+        {
+            var login = "u" + System.Guid.NewGuid().ToString("N").Substring(0, 12);
+            SQL.X(BdItem.Main, "IF NOT EXISTS (SELECT * FROM Aplicacao WHERE Nome = 'CIBE') INSERT INTO Aplicacao (Nome) VALUES ('CIBE')");
+            SQL.X(BdItem.Main, "INSERT INTO Utilizador (Login) VALUES (@login)", SQL.Parameter("login", login));
+            Assert.True(Service.ShouldAskForPassword(login));
+
+            SQL.X(BdItem.Main, "INSERT INTO PerfilDaAplicacao (FK_Aplicacao, Nome) SELECT MIN(PK_Aplicacao), 'Supervisor' FROM Aplicacao WHERE Nome = 'CIBE'; " +
+                "INSERT INTO UtilizadorNoPerfil (FK_Utilizador, FK_PerfilDaAplicacao) SELECT PK_Utilizador, LAST_INSERT_ID() FROM Utilizador WHERE Login = @login",
+                SQL.Parameter("login", login));
+            Assert.False(Service.ShouldAskForPassword(login));
+        }
     }
 }
