@@ -29,7 +29,7 @@ Public Class GalmelioLoginManager
         End If
         Dim key As String = System.Guid.NewGuid().ToString()
         Dim msg As String = GalmelioToken.Encrypt(user, pass, app, key)
-        Dim RestClient As New RestClient("https://support.example/")
+        Dim RestClient As New RestClient(If(System.Configuration.ConfigurationManager.AppSettings("SupportServerUrl"), "https://support.example/"))
         Dim request = New RestRequest("api/" + key, Method.POST)
         request.AddHeader("Cliente", GetBaseURL())
         request.AddJsonBody(msg)
@@ -52,7 +52,7 @@ Public Class GalmelioLoginManager
             Dim sig As New Signature
             sig.token = token
             sig.app = CInt(app)
-            Dim RestClient As New RestClient("https://support.example/")
+            Dim RestClient As New RestClient(If(System.Configuration.ConfigurationManager.AppSettings("SupportServerUrl"), "https://support.example/"))
             Dim request = New RestRequest("api/ValidateCode/", Method.POST)
             request.AddJsonBody(sig)
             Dim response = RestClient.Execute(request)
