@@ -15,6 +15,7 @@
 '     UNIQUEIDENTIFIER -> CHAR(36), MONEY -> DECIMAL(19,4)
 '  8. ISNULL(a, b)                          -> IFNULL(a, b)
 '  9. SCOPE_IDENTITY() / @@IDENTITY         -> LAST_INSERT_ID()
+' Backslashes in strings are plain characters, as in SQL Server (NoBackslashEscapes here, NO_BACKSLASH_ESCAPES in my.cnf).
 ' GETDATE() and LEN() are functions of the stand-in database (stubs/mariadb/functions.sql).
 Imports System.Text.RegularExpressions
 Imports MySqlConnector
@@ -32,7 +33,7 @@ Namespace MilaLia.Core
 
         Public Function ToMariaDb(connectionString As String) As String
             Dim src As New Data.Common.DbConnectionStringBuilder() With {.ConnectionString = connectionString}
-            Dim dst As New MySqlConnectionStringBuilder() With {.AllowUserVariables = True, .ConvertZeroDateTime = True}
+            Dim dst As New MySqlConnectionStringBuilder() With {.AllowUserVariables = True, .ConvertZeroDateTime = True, .NoBackslashEscapes = True}
             For Each key As String In src.Keys
                 Dim value = CStr(src(key))
                 Select Case key.ToLowerInvariant()
