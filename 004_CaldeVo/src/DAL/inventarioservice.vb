@@ -644,8 +644,9 @@ Namespace DAL
 
             'insere novo ano,muda o fk_ano na configuracao
             Dim anoAnterior As I_Ano = New I_Ano(Pk_AnoASubstiruir)
+            anoAnterior.Bloqueado = True
+            anoAnterior.Save()
             ' The new year is saved first so that it has a Pk_Ano to put into the configuration.
-            ' The old year's Bloqueado flag is not changed here.
             Dim anoNovo As I_Ano = New I_Ano
             anoNovo.Ano = anoAnterior.Ano + 1
             anoNovo.Save()
