@@ -199,9 +199,9 @@ Public Class ImpressoesService
                     End If
                 End If
 
-                ' Expects one write-off row per asset, dated or not; Find gives Nothing when there
-                ' is none. A write-off in or before Ano removes the asset.
-                Dim CheckAbate As I_InventarioAbate = ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                ' An asset with no write-off row reads as one with an undated row (and likewise
+                ' for the acquisition row below). A write-off in or before Ano removes the asset.
+                Dim CheckAbate As I_InventarioAbate = If(ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAbate)
                 If (CheckAbate.DataHasValue) Then
                     If (CheckAbate.Data.Year <= Ano) Then
                         Continue For
@@ -220,7 +220,7 @@ Public Class ImpressoesService
                 Dim mbem As String = mClassificadInv.Classificacao.Substring(5)
 
 
-                Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
                 Dim mCodAquisicao As I_CodAquisicao = ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mAquisicaoItemdoInventario.Fk_CodAquisicao)
                 Dim TipoAquisicao As String = ""
                 If (mCodAquisicao IsNot Nothing) Then TipoAquisicao = mCodAquisicao.Codigo
@@ -295,7 +295,7 @@ Public Class ImpressoesService
                     End If
                 End If
 
-                Dim CheckAbate As I_InventarioAbate = ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim CheckAbate As I_InventarioAbate = If(ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAbate)
                 If (CheckAbate.DataHasValue) Then
                     If (CheckAbate.Data.Year <= Ano) Then 'RULE-03 
                         Continue For
@@ -313,7 +313,7 @@ Public Class ImpressoesService
                 Dim mbem As String = mClassificadInv.Classificacao.Substring(5)
 
 
-                Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
                 Dim mCodAquisicao As I_CodAquisicao = ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mAquisicaoItemdoInventario.Fk_CodAquisicao)
                 Dim TipoAquisicao As String = ""
                 If (mCodAquisicao IsNot Nothing) Then TipoAquisicao = mCodAquisicao.Codigo
@@ -321,9 +321,7 @@ Public Class ImpressoesService
                 Dim dtAlteracao As DataTable = DaUtilmaAlteracaoDoAno(_pk_Inventario, Ano) 'obtem a ultima alteracao do ano, caso necessario
                 Dim AnoAlteracao As String = ""
                 Dim TipoAlteracao As String = ""
-                ' Held as Integer, so the stored change is rounded to a whole number. A change
-                ' between -0.5 and 0.5 becomes 0 and gives no row below.
-                Dim ValorAlteracao As Integer = 0
+                Dim ValorAlteracao As Double = 0
 
                 If (dtAlteracao.Rows.Count > 0) Then
                     Dim mCodAlteracao As I_CodAlteracao = ColCodAlteracao.Find(Function(x) x.Pk_CodAlteracao = dtAlteracao.Rows(0)(2))
@@ -401,12 +399,12 @@ Public Class ImpressoesService
                 Dim mbem As String = mClassificadInv.Classificacao.Substring(5)
 
 
-                Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
                 Dim mCodAquisicao As I_CodAquisicao = ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mAquisicaoItemdoInventario.Fk_CodAquisicao)
                 Dim TipoAquisicao As String = ""
                 If (mCodAquisicao IsNot Nothing) Then TipoAquisicao = mCodAquisicao.Codigo
 
-                Dim mAbateItemdoInventario As I_InventarioAbate = ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim mAbateItemdoInventario As I_InventarioAbate = If(ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAbate)
                 Dim mCodAbate As I_CodAbate = ColCodAbate.Find(Function(x) x.Pk_CodAbate = mAbateItemdoInventario.Fk_CodAbate)
                 Dim TipoAbate As String = ""
                 If (mCodAbate IsNot Nothing) Then TipoAbate = mCodAbate.Codigo
@@ -535,7 +533,7 @@ Public Class ImpressoesService
                     End If
                 Next
 
-                Dim mAbate As I_InventarioAbate = ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim mAbate As I_InventarioAbate = If(ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAbate)
                 If (mAbate.DataHasValue) Then
                     If (mAbate.Data.Year <= Ano) Then Continue For ' RULE-03
                 End If
@@ -551,8 +549,8 @@ Public Class ImpressoesService
                 If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
 
 
-                Dim mCodAquisicao As I_InventarioAquisicao = ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
-                Dim mCodAquisicaocod As I_CodAquisicao = ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mCodAquisicao.Fk_CodAquisicao)
+                Dim mCodAquisicao As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
+                Dim mCodAquisicaocod As I_CodAquisicao = If(ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mCodAquisicao.Fk_CodAquisicao), New I_CodAquisicao)
 
                 Dim mAlteracao As List(Of I_InventarioAlteracao) = ColAlteracao.FindAll(Function(x) x.Fk_Inventario = _pk_Inventario)
                 Dim ultimoItem As I_CodAlteracao = Nothing
@@ -676,7 +674,7 @@ Public Class ImpressoesService
                     End If
                 Next
 
-                Dim mAbate As I_InventarioAbate = ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim mAbate As I_InventarioAbate = If(ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAbate)
                 If (mAbate.DataHasValue) Then
                     If (mAbate.Data.Year <= Ano) Then Continue For 'RULE-03
                 End If
@@ -692,8 +690,8 @@ Public Class ImpressoesService
                 If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
 
 
-                Dim mCodAquisicao As I_InventarioAquisicao = ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
-                Dim mCodAquisicaocod As I_CodAquisicao = ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mCodAquisicao.Fk_CodAquisicao)
+                Dim mCodAquisicao As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
+                Dim mCodAquisicaocod As I_CodAquisicao = If(ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mCodAquisicao.Fk_CodAquisicao), New I_CodAquisicao)
 
                 Dim mAlteracao As List(Of I_InventarioAlteracao) = ColAlteracao.FindAll(Function(x) x.Fk_Inventario = _pk_Inventario)
                 Dim ultimoItem As I_CodAlteracao = Nothing
@@ -804,9 +802,8 @@ Public Class ImpressoesService
                 End If
 
                 For Each aMapaItem As Dto.DTOAmortizacao In mMapaAmortizacao
-                    ' Unlike the F003 maps, this sums the entries from Ano onwards, including
-                    ' Ano's own.
-                    If (aMapaItem.Data.Year >= Ano) Then
+                    ' As in the F003 maps, the entries before Ano.
+                    If (aMapaItem.Data.Year < Ano) Then
                         AmortizacaoAcumulada = AmortizacaoAcumulada + aMapaItem.ValorAmortizacao
                     End If
                 Next
@@ -823,12 +820,12 @@ Public Class ImpressoesService
                 If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
 
 
-                Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
                 Dim mCodAquisicao As I_CodAquisicao = ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mAquisicaoItemdoInventario.Fk_CodAquisicao)
 
                 Dim mAlteracao As List(Of I_InventarioAlteracao) = ColAlteracao.FindAll(Function(x) x.Fk_Inventario = _pk_Inventario)
 
-                Dim mAbateDoItemdoInventario As I_InventarioAbate = ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario)
+                Dim mAbateDoItemdoInventario As I_InventarioAbate = If(ColAbate.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAbate)
 
                 ' A write-off in or before Ano drops the asset.
                 If (mAbateDoItemdoInventario.DataHasValue) Then
@@ -868,7 +865,7 @@ Public Class ImpressoesService
                 Dim totalpatrimonioinicialLiquido As Double = TotalPatrimonioinicialBruto - AmortizacaoAcumulada 'patrimonio-amortizacao acumulada inicial
 
                 Dim TotalAcrescimosfinal As Double = Acrescimos_Aquisicoes + Acrescimos_Reavaliacoes
-                Dim Diminuicoes_Desvalorizacoes As Double = mClassificacao.TaxaAmortizacao + Acrescimos_ReparacoesBeneficacoes + mAbateDoItemdoInventario.Receita
+                Dim Diminuicoes_Desvalorizacoes As Double = ValorAmortizacao + Acrescimos_ReparacoesBeneficacoes + mAbateDoItemdoInventario.Receita
 
                 ' Example: 1200 + 100 (key 5) + 50 (key 2) - 0 receipt - 30 (key 3) = 1320.
                 Dim totalpatrimonioinicialBruto_Final As Double = TotalPatrimonioinicialBruto + TotalAcrescimosfinal - mAbateDoItemdoInventario.Receita - Acrescimos_ReparacoesBeneficacoes
@@ -883,7 +880,7 @@ Public Class ImpressoesService
                 dt.Rows.Add(mClasse, mTipoBem, mbem, mClassificacao.Designacao, TotalPatrimonioinicialBruto, totalpatrimonioinicialLiquido, _
                                         mAquisicaoItemdoInventario.Valor, Acrescimos_Aquisicoes, Acrescimos_Reavaliacoes, _
                                         TotalAcrescimosfinal, mAbateDoItemdoInventario.Receita, Acrescimos_ReparacoesBeneficacoes, _
-                                        mClassificacao.TaxaAmortizacao, AmortizacaoAcumulada, Diminuicoes_Desvalorizacoes, totalpatrimonioinicialBruto_Final, _
+                                        ValorAmortizacao, AmortizacaoAcumulada, Diminuicoes_Desvalorizacoes, totalpatrimonioinicialBruto_Final, _
                                         totalpatrimonioinicialLiquido_Final, (totalValorizacao_Bruto), (totalValorizacao_Liquido))
 
             End If
@@ -1080,7 +1077,8 @@ Public Class ImpressoesService
     End Function
     ''' <summary>
     ''' Every selected column is also grouped, so each alteration row forms its own group and
-    ''' MAX(Data) is taken per row. Callers treat Nothing as an asset with no alteration.
+    ''' MAX(Data) is taken per row; the newest Data comes first. Callers treat Nothing as an asset
+    ''' with no alteration.
     ''' </summary>
     Private Function DaUltimaLinhaAlteracaoDoInventario(Pk_Inventario As Integer) As I_InventarioAlteracao
         Return DB.Select(New Aggregate(I_InventarioAlteracao.Pk_InventarioAlteracaoColumn, "Pk_InventarioAlteracao", AggregateFunction.GroupBy), _
@@ -1093,6 +1091,7 @@ Public Class ImpressoesService
                          New Aggregate(I_InventarioAlteracao.DataColumn, AggregateFunction.Max)) _
                 .From(I_InventarioAlteracao.Schema) _
                 .Where(I_InventarioAlteracao.Columns.Fk_Inventario).IsEqualTo(Pk_Inventario) _
+                .OrderDesc(I_InventarioAlteracao.Columns.Data) _
                 .ExecuteSingle(Of I_InventarioAlteracao)()
     End Function
 
