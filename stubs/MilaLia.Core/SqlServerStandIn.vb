@@ -12,9 +12,11 @@
 '  5. SELECT [DISTINCT] TOP n ...           -> SELECT [DISTINCT] ... LIMIT n
 '  6. IDENTITY / IDENTITY(s,i)              -> AUTO_INCREMENT (in CREATE/ALTER TABLE only)
 '  7. column types (in CREATE/ALTER TABLE only): VARCHAR(MAX)/NVARCHAR(MAX)/NTEXT -> LONGTEXT, IMAGE/VARBINARY(MAX) -> LONGBLOB,
-'     UNIQUEIDENTIFIER -> CHAR(36), MONEY -> DECIMAL(19,4)
+'     UNIQUEIDENTIFIER -> CHAR(36), MONEY -> DECIMAL(19,4), FLOAT -> DOUBLE (SQL Server's FLOAT has
+'     8 bytes), BIT -> BOOLEAN (read back as Boolean)
 '  8. ISNULL(a, b)                          -> IFNULL(a, b)
 '  9. SCOPE_IDENTITY() / @@IDENTITY         -> LAST_INSERT_ID()
+' Backslashes in strings are plain characters, as in SQL Server (NoBackslashEscapes here, NO_BACKSLASH_ESCAPES in my.cnf).
 ' GETDATE() and LEN() are functions of the stand-in database (stubs/mariadb/functions.sql).
 Imports System.Text.RegularExpressions
 Imports MySqlConnector
@@ -32,7 +34,7 @@ Namespace MilaLia.Core
 
         Public Function ToMariaDb(connectionString As String) As String
             Dim src As New Data.Common.DbConnectionStringBuilder() With {.ConnectionString = connectionString}
-            Dim dst As New MySqlConnectionStringBuilder() With {.AllowUserVariables = True, .ConvertZeroDateTime = True}
+            Dim dst As New MySqlConnectionStringBuilder() With {.AllowUserVariables = True, .ConvertZeroDateTime = True, .NoBackslashEscapes = True}
             For Each key As String In src.Keys
                 Dim value = CStr(src(key))
                 Select Case key.ToLowerInvariant()
@@ -105,6 +107,8 @@ Namespace MilaLia.Core
             s = Regex.Replace(s, "\bVARBINARY\s*\(\s*MAX\s*\)|\bIMAGE\b(?=\s*(NULL|NOT|,|\)|$))", "LONGBLOB", Opt)
             s = Regex.Replace(s, "\bUNIQUEIDENTIFIER\b", "CHAR(36)", Opt)
             s = Regex.Replace(s, "\bMONEY\b", "DECIMAL(19,4)", Opt)
+            s = Regex.Replace(s, "\bFLOAT\b(?!\s*\()", "DOUBLE", Opt)
+            s = Regex.Replace(s, "\bBIT\b", "BOOLEAN", Opt)
             Return s
         End Function
 
