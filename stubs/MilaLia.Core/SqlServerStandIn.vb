@@ -22,6 +22,7 @@
 ' 13. EXEC proc [args]                      -> CALL proc(args)
 ' 14. in CREATE/ALTER TABLE, before 6 and 7: [col] [type] -> [col] type; COLLATE SQL_..., CLUSTERED,
 '     [TEXTIMAGE_]ON [PRIMARY] -> dropped
+' Backslashes in strings are plain characters, as in SQL Server (NoBackslashEscapes here, NO_BACKSLASH_ESCAPES in my.cnf).
 ' GETDATE() and LEN() are functions of the stand-in database (stubs/mariadb/functions.sql).
 Imports System.Text.RegularExpressions
 Imports MySqlConnector
@@ -39,7 +40,7 @@ Namespace MilaLia.Core
 
         Public Function ToMariaDb(connectionString As String) As String
             Dim src As New Data.Common.DbConnectionStringBuilder() With {.ConnectionString = connectionString}
-            Dim dst As New MySqlConnectionStringBuilder() With {.AllowUserVariables = True, .ConvertZeroDateTime = True}
+            Dim dst As New MySqlConnectionStringBuilder() With {.AllowUserVariables = True, .ConvertZeroDateTime = True, .NoBackslashEscapes = True}
             For Each key As String In src.Keys
                 Dim value = CStr(src(key))
                 Select Case key.ToLowerInvariant()
