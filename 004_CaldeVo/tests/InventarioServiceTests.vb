@@ -72,4 +72,87 @@ Public Class InventarioServiceTests
         Assert.Equal(1, New I_InventarioCollection().Where(I_Inventario.Columns.NumInventario, num).Load().Count)
     End Sub
 
+    <Fact>
+    Public Sub ApagarInventario_ApagaBemELinhasAssociadas()
+        Dim msg As String = Nothing
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today, msg).Pk_Inventario
+        svc.GravaInventarioAlteracao(0, pk, 1, Date.Today, 10, 5, 20, "teste")
+        Call New I_Amortizacao With {.FkInventario = pk, .ValorBruto = 100}.Save()
+
+        svc.ApagarInventario(pk)
+        Assert.True(svc.CarregaInventarioPorPk(pk).IsNew)
+        Assert.True(svc.CarregaInventarioAbate(pk).IsNew)
+        Assert.True(svc.CarregaInventarioAquisicao(pk).IsNew)
+        Assert.True(New AmortizacaoService().CarregaAmortizacaoDoInventario(pk).IsNew)
+        Assert.Equal(0, svc.CarregaInventarioAlteracao(pk).Count)
+        Assert.True(New I_Amortizacao(I_Amortizacao.Columns.FkInventario, pk).IsNew)
+    End Sub
+
+    <Fact>
+    Public Sub ReordernarInventarios_FechaBuracosNaNumeracao()
+        Dim cls = NovaClassificacao(5, 20)
+        Dim msg As String = Nothing
+        Dim num = NovoNum()
+        Dim pks = {0, 3, 7}.Select(Function(d) Grava(0, num + d, Tag & d, cls, Date.Today, msg).Pk_Inventario).ToList()
+
+        svc.ReordernarInventarios()
+        Dim nums = pks.Select(Function(pk) svc.CarregaInventarioPorPk(pk).NumInventario).ToList()
+        Assert.Equal({nums(0), nums(0) + 1, nums(0) + 2}, nums)
+        Assert.Equal(nums(2), svc.CarregaUltimoNumEventario())
+    End Sub
+
+    ''' <summary>Entity, building, floor and room named after the test; the ids in that order.</summary>
+    Private Shared Function NovoLocal() As Integer()
+        Dim ent As New I_Entidade With {.NomeEntidade = "Ent" & Tag} : ent.Save()
+        Dim ed As New I_Edificio With {.Descricao = "Ed" & Tag, .Fk_Entidade = ent.PK_Entidade} : ed.Save()
+        Dim pis As New I_Piso With {.Descricao = "P1", .FK_Edificio = ed.PK_Edificio} : pis.Save()
+        Dim sal As New I_Sala With {.Descricao = "S1", .FK_Piso = pis.PK_Piso} : sal.Save()
+        Return {ent.PK_Entidade, ed.PK_Edificio, pis.PK_Piso, sal.PK_Sala}
+    End Function
+
+    <Fact>
+    Public Sub ListarInventarioAvancado_FiltraTextoDatasNumerosAbatesEPagina()
+        Dim l = NovoLocal()
+        Dim cls = NovaClassificacao(5, 20)
+        Dim msg As String = Nothing
+        Dim num = NovoNum()
+        Dim pks = {0, 1, 2}.Select(Function(d) Grava(0, num + d, Tag & "av" & d, cls, New Date(2019, 1 + d, 1), msg, l(1), l(2), l(3)).Pk_Inventario).ToList()
+        svc.GravaInventarioAbate(0, pks(2), 1, New Date(2021, 1, 1), 0, "", 0, "teste")
+        Dim dz As Date = Nothing
+
+        Dim todos = svc.ListarInventarioAvancado(Tag & "av", -1, 0, False, False, dz, dz, False, 0, 0, Nothing, Nothing)
+        Assert.Equal({num + 2, num + 1, num}, todos.Select(Function(x) x.NumInventario))
+        Assert.Equal("Ent" & Tag & " - Ed" & Tag & " - P1 - S1", todos(0).Localizacao)
+        Assert.Equal({True, False, False}, todos.Select(Function(x) x.TemAbate))
+
+        Dim pag = svc.ListarInventarioAvancado(Tag & "av", 2, 0, False, False, dz, dz, False, 0, 0, Nothing, Nothing)
+        Assert.Equal({num + 2, num + 1}, pag.Select(Function(x) x.NumInventario))
+        Assert.Equal({num}, svc.ListarInventarioAvancado(Tag & "av", 2, num + 1, False, False, dz, dz, False, 0, 0, Nothing, Nothing).Select(Function(x) x.NumInventario))
+
+        Assert.Equal({pks(2)}, svc.ListarInventarioAvancado(Tag & "av", -1, 0, True, False, dz, dz, False, 0, 0, Nothing, Nothing).Select(Function(x) x.Pk_Inventario))
+        Assert.Equal({pks(1)}, svc.ListarInventarioAvancado(Tag & "av", -1, 0, False, True, New Date(2019, 2, 1), New Date(2019, 2, 28), False, 0, 0, Nothing, Nothing).Select(Function(x) x.Pk_Inventario))
+        Assert.Equal({num + 1, num}, svc.ListarInventarioAvancado(Tag & "av", -1, 0, False, False, dz, dz, True, num + 1, num, Nothing, Nothing).Select(Function(x) x.NumInventario))
+        Assert.Equal({pks(2), pks(0)}, svc.ListarInventarioAvancado("", -1, 0, False, False, dz, dz, False, 0, 0, New List(Of Integer) From {pks(0), pks(2)}, Nothing).Select(Function(x) x.Pk_Inventario))
+    End Sub
+
+    <Fact>
+    Public Sub ListarInventarioLocalizacao_EFixa_DaoBensDoLocal()
+        Dim l = NovoLocal()
+        Dim cls = NovaClassificacao(5, 20)
+        Dim msg As String = Nothing
+        Dim num = NovoNum()
+        Dim naSala = Grava(0, num, Tag & "s", cls, Date.Today, msg, l(1), l(2), l(3)).Pk_Inventario
+        Dim noEdificio = Grava(0, num + 1, Tag & "e", cls, Date.Today, msg, l(1)).Pk_Inventario
+
+        Dim doEdificio = svc.ListarInventarioLocalizacao(l(1), 0, 0, False, -1, 0)
+        Assert.Equal({noEdificio, naSala}, doEdificio.Select(Function(x) x.Pk_Inventario))
+        Assert.Equal({"Ent" & Tag & " - Ed" & Tag, "Ent" & Tag & " - Ed" & Tag & " - P1 - S1"}, doEdificio.Select(Function(x) x.Localizacao))
+        Assert.Equal({naSala}, svc.ListarInventarioLocalizacao(l(1), l(2), l(3), False, 10, 0).Select(Function(x) x.Pk_Inventario))
+
+        Dim fixa = svc.ListarInventarioLocalizacaoFixa(l(1), l(2), l(3), -1, 0)
+        Assert.Equal({naSala}, fixa.Select(Function(x) x.Pk_Inventario))
+        Assert.Equal("Ent" & Tag & " - Ed" & Tag & " - P1 - S1", fixa(0).Localizacao)
+        Assert.Equal({noEdificio}, svc.ListarInventarioLocalizacaoFixa(l(1), 0, 0, -1, 0).Select(Function(x) x.Pk_Inventario))
+    End Sub
+
 End Class
