@@ -2046,12 +2046,6 @@ Namespace DAL
                 NomeEntidade = ent.NomeEntidade
             End If
 
-            ' The " - " separator is added only before parts that have a name, so missing parts
-            ' leave no empty separator.
-            If NomeEntidade <> "" Then NomeEntidade = " - " & NomeEntidade
-            If Not String.IsNullOrWhiteSpace(np) Then np = " - " & np
-            If Not String.IsNullOrWhiteSpace(ns) Then ns = " - " & ns
-
             Dim Colunas As String = xtop & Tables.I_Inventario & "." & I_Inventario.Columns.Pk_Inventario & "," _
                 & Tables.I_Inventario & "." & I_Inventario.Columns.NumInventario & "," _
                 & Tables.I_Inventario & "." & I_Inventario.Columns.Nome & "," _
