@@ -155,4 +155,103 @@ Public Class InventarioServiceTests
         Assert.Equal({noEdificio}, svc.ListarInventarioLocalizacaoFixa(l(1), 0, 0, -1, 0).Select(Function(x) x.Pk_Inventario))
     End Sub
 
+    <Fact>
+    Public Sub GravaInventarioAquisicao_ActualizaAquisicaoAmortizacaoEDocumento()
+        Dim msg As String = Nothing
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2020, 5, 6), msg).Pk_Inventario
+        Dim aqPk = svc.CarregaInventarioAquisicao(pk).Pk_InventarioAquisicao
+        Grava(pk, svc.CarregaInventarioPorPk(pk).NumInventario, Tag, NovaClassificacao(4, 25), New Date(2020, 5, 6), msg)
+
+        svc.GravaInventarioAquisicao(0, pk, 3, 1, 1200, 1500, 12, New Date(2020, 6, 1), New Date(2021, 5, 31), 125, 300, True)
+        Dim aq = svc.CarregaInventarioAquisicao(pk)
+        Assert.Equal(aqPk, aq.Pk_InventarioAquisicao)
+        Assert.Equal(Tuple.Create(3, 1200.0, 12, New Date(2021, 5, 31), 300.0, True), Tuple.Create(aq.Fk_CodAquisicao, aq.Valor, aq.NumeroRendas, aq.DataTermo, aq.ValorResidual, aq.OpcaoCompra))
+        Dim am = New AmortizacaoService().CarregaAmortizacaoDoInventario(pk)
+        Assert.Equal(Tuple.Create(3, 4, 25.0, New Date(2020, 5, 6)), Tuple.Create(am.Fk_CodAquisicao, am.VidaUtil, am.Taxa, am.Data))
+
+        svc.GravaDocumento(aqPk, {1, 2, 3}, "fatura.pdf", "Aquisicao", "teste")
+        Dim doc = New AmortizacaoService().CarregaDocumentoAquisicao(pk)
+        Assert.Equal({CByte(1), CByte(2), CByte(3)}, doc.Documento)
+        Assert.Equal("fatura.pdf", svc.CarregaDocumento(aqPk, "Aquisicao").NomeDocumento)
+        svc.ApagaDocumento(doc.Pk_Documento)
+        Assert.Null(svc.CarregaDocumentoPk(doc.Pk_Documento))
+    End Sub
+
+    <Fact>
+    Public Sub GravaInventarioAlteracao_GuardaLinhaEDocumentos()
+        Dim msg As String = Nothing
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2020, 5, 6), msg).Pk_Inventario
+        Dim cod As New I_CodAlteracao With {.Codigo = "GR", .Designacao = Tag} : cod.Save()
+        Dim docs As New List(Of DTODocumento) From {New DTODocumento({7}, "a.pdf"), New DTODocumento({8, 9}, "b.pdf")}
+
+        svc.GravaInventarioAlteracao(0, pk, cod.Pk_CodAlteracao, New Date(2022, 5, 6), -30.5, 4, 25, docs)
+        Dim alt = svc.CarregaInventarioAlteracao(pk).Single()
+        Assert.Equal(Tuple.Create(-30.5, 4, 25.0), Tuple.Create(alt.ValorAlteracao, alt.VidaUtil, alt.TaxaAmortisacao))
+        Assert.Equal({"a.pdf", "b.pdf"}, svc.DaDocumentos(alt.Pk_InventarioAlteracao, "Alteracao").Select(Function(d) d.NomeDocumento).OrderBy(Function(n) n))
+        Dim ams As New AmortizacaoService()
+        Assert.Equal("GR", ams.CarregaCodAlteracao(alt.Fk_CodAlteracao).Codigo)
+        Assert.Equal(2, ams.CarregaDocumentosDoInventarioDoAno(pk, 2022).Count)
+        Assert.Equal(0, ams.CarregaDocumentosDoInventarioDoAno(pk, 2021).Count)
+        Assert.Equal(2, ams.CarregaDocumentoDoInventarioDaData(pk, New Date(2022, 5, 6)).Count)
+
+        svc.GravaInventarioAlteracao(alt.Pk_InventarioAlteracao, pk, cod.Pk_CodAlteracao, New Date(2022, 5, 6), -40, 4, 25, "teste")
+        Assert.Equal(-40.0, svc.CarregaInventarioAlteracao(pk).Single().ValorAlteracao)
+    End Sub
+
+    ''' <summary>The year's only row in I_Ano, locked or open; Nothing leaves the year without a row.</summary>
+    Private Shared Sub Ano(y As Integer, bloqueado As Boolean?)
+        I_Ano.Delete(I_Ano.Columns.Ano, y)
+        If bloqueado.HasValue Then Call New I_Ano With {.Ano = y, .Bloqueado = bloqueado.Value}.Save()
+    End Sub
+
+    <Fact>
+    Public Sub GravaInventarioAbate_EBloqueiosPeloAno()
+        Ano(2391, True) : Ano(2392, False) : Ano(2393, Nothing)
+        Dim msg As String = Nothing
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2392, 1, 10), msg).Pk_Inventario
+        Dim abPk = svc.CarregaInventarioAbate(pk).Pk_InventarioAbate
+        Dim cod As New I_CodAbate With {.Codigo = "AB", .Designacao = Tag} : cod.Save()
+
+        svc.GravaInventarioAbate(0, pk, cod.Pk_CodAbate, New Date(2391, 6, 1), 15, "R1", 0, "teste")
+        Dim ams As New AmortizacaoService()
+        Dim ab = ams.CarregaAbateDoInventario(pk)
+        Assert.Equal(Tuple.Create(abPk, 15.0, New Date(2391, 6, 1)), Tuple.Create(ab.Pk_InventarioAbate, ab.Receita, ab.Data))
+        Assert.Equal("AB", ams.CarregaCodAbate(ab.Fk_CodAbate).Codigo)
+        svc.GravaDocumento(abPk, {5}, "auto.pdf", "Abate", "teste")
+        Assert.Equal("auto.pdf", ams.CarregaDocumentoDoInventarioDoAbate(pk).NomeDocumento)
+
+        Assert.True(svc.EstaBloqueadoParaAbate(pk))
+        Assert.False(svc.EstaBloqueadoInv(pk))
+        svc.GravaInventarioAbate(0, pk, cod.Pk_CodAbate, New Date(2392, 6, 1), 15, "R1", 0, "teste")
+        Assert.False(svc.EstaBloqueadoParaAbate(pk))
+        Ano(2392, True)
+        Assert.True(svc.EstaBloqueadoInv(pk))
+        Ano(2392, False)
+
+        Dim alts = {2391, 2392, 2393}.Select(Function(y)
+                                                 svc.GravaInventarioAlteracao(0, pk, 1, New Date(y, 2, 1), 1, 4, 25, "teste")
+                                                 Return svc.CarregaInventarioAlteracao(pk).Max(Function(a) a.Pk_InventarioAlteracao)
+                                             End Function).ToList()
+        Assert.Equal({alts(0), alts(2)}, svc.GetIdsLinhasAlteracaobloqueadas(pk))
+        Assert.Equal({False, True, False}, alts.Select(Function(a) svc.PodeApagarLinhaAlteracao(a)))
+    End Sub
+
+    <Fact>
+    Public Sub VerificaAssociaInventarioAmortizacao_CriaAmortizacaoEmFalta()
+        Dim cls = NovaClassificacao(10, 10)
+        Dim comData As New I_Inventario With {.NumInventario = NovoNum(), .Fk_ClassificacaoInventario = cls, .Data = New Date(2018, 7, 1)} : comData.Save()
+        Dim semData As New I_Inventario With {.NumInventario = NovoNum(), .Fk_ClassificacaoInventario = cls} : semData.Save()
+        Dim pks = {comData.Pk_Inventario, semData.Pk_Inventario}
+
+        Dim falta = svc.DevListaInventarioSemAmortizacao().Where(Function(x) pks.Contains(x.Pk_Inventario)).ToList()
+        Assert.Equal({New Date(2018, 7, 1), New Date(1900, 1, 1)}, falta.Select(Function(x) x.Data))
+        Assert.Equal({cls, cls}, falta.Select(Function(x) x.Fk_ClassificacaoInventario))
+
+        svc.VerificaAssociaInventarioAmortizacao()
+        Dim am = New AmortizacaoService().CarregaAmortizacaoDoInventario(comData.Pk_Inventario)
+        Assert.Equal(Tuple.Create("Aquisição", 10, 10.0, New Date(2018, 7, 1)), Tuple.Create(am.Tipo, am.VidaUtil, am.Taxa, am.Data))
+        Assert.Equal(New Date(1900, 1, 1), New AmortizacaoService().CarregaAmortizacaoDoInventario(semData.Pk_Inventario).Data)
+        Assert.DoesNotContain(svc.DevListaInventarioSemAmortizacao(), Function(x) pks.Contains(x.Pk_Inventario))
+    End Sub
+
 End Class
