@@ -66,6 +66,7 @@ Public Class InventarioServiceTests
         Assert.True(svc.ExisteNumInventario(num, 0))
         Assert.False(svc.ExisteNumInventario(num + 1, 0))
         Assert.False(svc.VerificaSePodeCriarCodigoInventario(num))
+        Assert.Equal({False, True}, {svc.TrocouNumInventario(inv.Pk_Inventario, num), svc.TrocouNumInventario(inv.Pk_Inventario, num + 1)})
 
         Assert.Null(Grava(0, num, Tag & "x", cls, Date.Today, msg))
         Assert.Equal("Este número de Inventário já Existe", msg)
