@@ -3119,7 +3119,7 @@ Namespace DAL
                 Return False
             Else
                 Dim Actual As Integer = inv.NumInventario
-                Return True
+                Return Actual <> NumInventario
             End If
 
         End Function
