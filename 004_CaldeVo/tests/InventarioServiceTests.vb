@@ -255,4 +255,91 @@ Public Class InventarioServiceTests
         Assert.DoesNotContain(svc.DevListaInventarioSemAmortizacao(), Function(x) pks.Contains(x.Pk_Inventario))
     End Sub
 
+    <Fact>
+    Public Sub AtualizaDataInventariosIguais_MudaDataDosIguaisERegista()
+        Dim cls = NovaClassificacao(5, 20)
+        Dim msg As String = Nothing
+        Dim num = NovoNum()
+        Dim pks = {0, 1, 2}.Select(Function(d) Grava(0, num + d, Tag & "ig", cls, New Date(2019, 4, 5), msg).Pk_Inventario).ToList()
+        svc.GravaInventarioAlteracao(0, pks(1), 1, New Date(2019, 6, 1), 10, 5, 20, "teste")
+        svc.GravaInventarioAbate(0, pks(2), 1, New Date(2020, 1, 1), 0, "", 0, "teste")
+        Dim modelo As New Dto.DTOInventario With {.Data = New Date(2019, 4, 5), .Classificacao = "Desig " & Tag & "ig", .Nome = Tag & "ig", .Altura = 3, .Comprimento = 1, .Largura = 2,
+            .Cor = "Azul", .Modelo = "M1", .RefMarca = "Marca", .Ceconomica = "", .Cfuncional = "", .Cpatrimonial = "", .Fk_ClassificacaoInventario = cls}
+        Assert.Equal(3, svc.DevTotalInventariosIguais(modelo))
+
+        Dim erros As String = Nothing
+        Assert.False(svc.AtualizaDataInventariosIguais(modelo, "2021-02-03", "teste", erros))
+        Assert.Contains("nº" & (num + 1) & " não foi alterado porque tem Alterações", erros)
+        Assert.Contains("nº" & (num + 2) & " não foi alterado porque já foi abatido", erros)
+        Assert.Equal({New Date(2021, 2, 3), New Date(2019, 4, 5), New Date(2019, 4, 5)}, pks.Select(Function(pk) svc.CarregaInventarioPorPk(pk).Data))
+        Assert.Equal(New Date(2021, 2, 3), New AmortizacaoService().CarregaAmortizacaoDoInventario(pks(0)).Data)
+        Dim log = New I_LogCollection().OrderByDesc(I_Log.Columns.PK_Log).Load()(0)
+        Assert.Equal("AUXILIO DATA ALTERADA", log.Descricao)
+        Assert.StartsWith("[{ IdInventario:" & pks(0) & ",NovaData:2021-02-03},", log.Alteracoes)
+
+        Assert.False(svc.AtualizaDataInventariosIguais(modelo, "2021-02-03", "teste", erros))
+        Assert.Equal("Foram Atualizados 0 Registos", erros)
+    End Sub
+
+    <Fact>
+    Public Sub CorrigeAquisicoesEAbatesRepetidos_DesligaOsMaisAntigos()
+        Dim msg As String = Nothing
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today, msg).Pk_Inventario
+        Dim aq0 = svc.CarregaInventarioAquisicao(pk).Pk_InventarioAquisicao
+        Dim ab0 = svc.CarregaInventarioAbate(pk).Pk_InventarioAbate
+        Dim aq1 As New I_InventarioAquisicao With {.Fk_Inventario = pk, .Valor = 7} : aq1.Save()
+        Dim ab1 As New I_InventarioAbate With {.Fk_Inventario = pk, .Fk_CodAbate = 0} : ab1.Save()
+
+        svc.CorrigeAquisicoesRepetidas("teste")
+        svc.CorrigeAbatesRepetidos("teste")
+        Assert.Equal(aq1.Pk_InventarioAquisicao, svc.CarregaInventarioAquisicao(pk).Pk_InventarioAquisicao)
+        Assert.Equal(-pk, New I_InventarioAquisicao(aq0).Fk_Inventario)
+        Assert.Equal(ab1.Pk_InventarioAbate, svc.CarregaInventarioAbate(pk).Pk_InventarioAbate)
+        Assert.Equal(-pk, New I_InventarioAbate(ab0).Fk_Inventario)
+    End Sub
+
+    <Fact>
+    Public Sub Conferencias_GravaTrancaRegistaErrosECorrige()
+        Dim l = NovoLocal()
+        Dim msg As String = Nothing
+        Dim num = NovoNum()
+        Dim pk = Grava(0, num, Tag, NovaClassificacao(5, 20), Date.Today, msg, l(1)).Pk_Inventario
+        Dim json = "[{""NumInv"":" & num & ",""Conf"":true},{""NumInv"":" & (num + 1) & ",""Conf"":false}]"
+        Dim cf = svc.SaveConferenciaLog(0, 2394, l(0), l(1), l(2), l(3), "Sala", json, "teste")
+        Assert.Equal(cf.PK_ConferenciasLog, svc.CarregaConferenciaLog(2394, l(0), l(1), l(2), l(3)).PK_ConferenciasLog)
+
+        Dim ano As Integer = 0
+        Assert.True(svc.BemFoiConferido(num, ano))
+        Assert.Equal(2394, ano)
+        Assert.False(svc.BemFoiConferido(num + 1, ano))
+
+        svc.TrancarConferenciaLog(cf.PK_ConferenciasLog, False, "teste")
+        svc.TrancarTodasConferenciaLogExcepto(2394)
+        Assert.False(svc.EstaTrancadoConferenciaLog(cf.PK_ConferenciasLog))
+        svc.TrancarConferenciaLogAnoCivil(2394)
+        Assert.True(svc.EstaTrancadoConferenciaLog(cf.PK_ConferenciasLog))
+
+        Dim er = svc.SaveErrosConferenciaLog(0, 2394, l(0), l(1), l(2), l(3), Tag, cf.PK_ConferenciasLog, "fora do sitio", num, pk, "teste")
+        Assert.Equal("fora do sitio", svc.CarregaErrosConferenciaLog(2394).Single(Function(e) e.Id = er.PK_ErrosConferenciasLog).ErrosObs)
+        Assert.True(svc.CorrigirLocalInventario(er.PK_ErrosConferenciasLog, pk, l(1), l(2), l(3)))
+        Assert.Equal(l(3), svc.CarregaInventarioPorPk(pk).FK_Sala)
+        Assert.DoesNotContain(svc.CarregaErrosConferenciaLog(2394), Function(e) e.Id = er.PK_ErrosConferenciasLog)
+        Assert.False(svc.CorrigirLocalInventario(0, -1, 0, 0, 0))
+    End Sub
+
+    <Fact>
+    Public Sub GuardaImagemInventario_LigaImagemAoBem()
+        Dim msg As String = Nothing
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today, msg).Pk_Inventario
+        Dim id = svc.GuardaImagemInventario(0, pk, {1, 2}, "teste")
+        Assert.Equal(id, svc.CarregaInventarioPorPk(pk).FK_Imagem)
+        Assert.Equal(id, svc.GuardaImagemInventario(id, pk, {3, 4, 5}, "teste"))
+        Assert.Equal({CByte(3), CByte(4), CByte(5)}, New ImagensService().GetObjImagem(id).Imagem)
+        Using rd = svc.DaFotoLogotipo(id)
+            Assert.True(rd.Read())
+            Assert.Equal({CByte(3), CByte(4), CByte(5)}, CType(rd("Content"), Byte()))
+            Assert.Equal("", rd("ContentType"))
+        End Using
+    End Sub
+
 End Class
