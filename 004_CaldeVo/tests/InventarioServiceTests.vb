@@ -11,8 +11,10 @@ Public Class InventarioServiceTests
         Return c.Pk_ClassificacaoInventario
     End Function
 
-    ''' <summary>An item saved as the application saves it; Mensagem gets the service's message.</summary>
-    Private Function Grava(pk As Integer, num As Integer, nome As String, cls As Integer, data As Date, ByRef msg As String,
+    Private msg As String
+
+    ''' <summary>An item saved as the application saves it; msg gets the service's message.</summary>
+    Private Function Grava(pk As Integer, num As Integer, nome As String, cls As Integer, data As Date,
                            Optional ed As Integer = 0, Optional piso As Integer = 0, Optional sala As Integer = 0,
                            Optional valor As Double = 100, Optional codAq As Integer = 0) As I_Inventario
         Return svc.GravaInventario(pk, num, "Desig " & nome, cls, 0, data, "RO1", 0, "", "", "", "Marca", "M1", "Azul", 1, 2, 3, "",
@@ -27,8 +29,7 @@ Public Class InventarioServiceTests
     Public Sub GravaInventario_CriaBemComLinhasAssociadas_EditaSemDuplicar()
         Dim cls = NovaClassificacao(8, 12.5)
         Dim num = NovoNum()
-        Dim msg As String = Nothing
-        Dim inv = Grava(0, num, Tag & "a", cls, New Date(2020, 3, 4, 15, 30, 0), msg, valor:=250.5, codAq:=2)
+        Dim inv = Grava(0, num, Tag & "a", cls, New Date(2020, 3, 4, 15, 30, 0), valor:=250.5, codAq:=2)
         Assert.Equal("", msg)
         Assert.True(inv.Pk_Inventario > 0)
         Assert.Equal(num, svc.CarregaUltimoNumEventario())
@@ -49,7 +50,7 @@ Public Class InventarioServiceTests
         Assert.Equal(Tuple.Create("Aquisição", 8, 12.5, New Date(2020, 3, 4)), Tuple.Create(am.Tipo, am.VidaUtil, am.Taxa, am.Data))
 
         ' An edit keeps its number, changes the item and leaves the acquisition and the single write-off row.
-        Dim ed = Grava(inv.Pk_Inventario, num, Tag & "b", cls, New Date(2020, 3, 4), msg, valor:=999)
+        Dim ed = Grava(inv.Pk_Inventario, num, Tag & "b", cls, New Date(2020, 3, 4), valor:=999)
         Assert.Equal(inv.Pk_Inventario, ed.Pk_Inventario)
         Assert.Equal(Tag & "b", svc.CarregaInventarioPorPk(inv.Pk_Inventario).Nome)
         Assert.Equal(250.5, svc.CarregaInventarioAquisicao(inv.Pk_Inventario).Valor)
@@ -60,23 +61,21 @@ Public Class InventarioServiceTests
     Public Sub GravaInventario_NumeroJaUsado_DevolveMensagem()
         Dim cls = NovaClassificacao(5, 20)
         Dim num = NovoNum()
-        Dim msg As String = Nothing
-        Dim inv = Grava(0, num, Tag, cls, Date.Today, msg)
+        Dim inv = Grava(0, num, Tag, cls, Date.Today)
         Assert.False(svc.ExisteNumInventario(num, inv.Pk_Inventario))
         Assert.True(svc.ExisteNumInventario(num, 0))
         Assert.False(svc.ExisteNumInventario(num + 1, 0))
         Assert.False(svc.VerificaSePodeCriarCodigoInventario(num))
         Assert.Equal({False, True}, {svc.TrocouNumInventario(inv.Pk_Inventario, num), svc.TrocouNumInventario(inv.Pk_Inventario, num + 1)})
 
-        Assert.Null(Grava(0, num, Tag & "x", cls, Date.Today, msg))
+        Assert.Null(Grava(0, num, Tag & "x", cls, Date.Today))
         Assert.Equal("Este número de Inventário já Existe", msg)
         Assert.Equal(1, New I_InventarioCollection().Where(I_Inventario.Columns.NumInventario, num).Load().Count)
     End Sub
 
     <Fact>
     Public Sub ApagarInventario_ApagaBemELinhasAssociadas()
-        Dim msg As String = Nothing
-        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today, msg).Pk_Inventario
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today).Pk_Inventario
         svc.GravaInventarioAlteracao(0, pk, 1, Date.Today, 10, 5, 20, "teste")
         Call New I_Amortizacao With {.FkInventario = pk, .ValorBruto = 100}.Save()
 
@@ -92,9 +91,8 @@ Public Class InventarioServiceTests
     <Fact>
     Public Sub ReordernarInventarios_FechaBuracosNaNumeracao()
         Dim cls = NovaClassificacao(5, 20)
-        Dim msg As String = Nothing
         Dim num = NovoNum()
-        Dim pks = {0, 3, 7}.Select(Function(d) Grava(0, num + d, Tag & d, cls, Date.Today, msg).Pk_Inventario).ToList()
+        Dim pks = {0, 3, 7}.Select(Function(d) Grava(0, num + d, Tag & d, cls, Date.Today).Pk_Inventario).ToList()
 
         svc.ReordernarInventarios()
         Dim nums = pks.Select(Function(pk) svc.CarregaInventarioPorPk(pk).NumInventario).ToList()
@@ -115,9 +113,8 @@ Public Class InventarioServiceTests
     Public Sub ListarInventarioAvancado_FiltraTextoDatasNumerosAbatesEPagina()
         Dim l = NovoLocal()
         Dim cls = NovaClassificacao(5, 20)
-        Dim msg As String = Nothing
         Dim num = NovoNum()
-        Dim pks = {0, 1, 2}.Select(Function(d) Grava(0, num + d, Tag & "av" & d, cls, New Date(2019, 1 + d, 1), msg, l(1), l(2), l(3)).Pk_Inventario).ToList()
+        Dim pks = {0, 1, 2}.Select(Function(d) Grava(0, num + d, Tag & "av" & d, cls, New Date(2019, 1 + d, 1), l(1), l(2), l(3)).Pk_Inventario).ToList()
         svc.GravaInventarioAbate(0, pks(2), 1, New Date(2021, 1, 1), 0, "", 0, "teste")
         Dim dz As Date = Nothing
 
@@ -140,10 +137,9 @@ Public Class InventarioServiceTests
     Public Sub ListarInventarioLocalizacao_EFixa_DaoBensDoLocal()
         Dim l = NovoLocal()
         Dim cls = NovaClassificacao(5, 20)
-        Dim msg As String = Nothing
         Dim num = NovoNum()
-        Dim naSala = Grava(0, num, Tag & "s", cls, Date.Today, msg, l(1), l(2), l(3)).Pk_Inventario
-        Dim noEdificio = Grava(0, num + 1, Tag & "e", cls, Date.Today, msg, l(1)).Pk_Inventario
+        Dim naSala = Grava(0, num, Tag & "s", cls, Date.Today, l(1), l(2), l(3)).Pk_Inventario
+        Dim noEdificio = Grava(0, num + 1, Tag & "e", cls, Date.Today, l(1)).Pk_Inventario
 
         Dim doEdificio = svc.ListarInventarioLocalizacao(l(1), 0, 0, False, -1, 0)
         Assert.Equal({noEdificio, naSala}, doEdificio.Select(Function(x) x.Pk_Inventario))
@@ -158,10 +154,9 @@ Public Class InventarioServiceTests
 
     <Fact>
     Public Sub GravaInventarioAquisicao_ActualizaAquisicaoAmortizacaoEDocumento()
-        Dim msg As String = Nothing
-        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2020, 5, 6), msg).Pk_Inventario
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2020, 5, 6)).Pk_Inventario
         Dim aqPk = svc.CarregaInventarioAquisicao(pk).Pk_InventarioAquisicao
-        Grava(pk, svc.CarregaInventarioPorPk(pk).NumInventario, Tag, NovaClassificacao(4, 25), New Date(2020, 5, 6), msg)
+        Grava(pk, svc.CarregaInventarioPorPk(pk).NumInventario, Tag, NovaClassificacao(4, 25), New Date(2020, 5, 6))
 
         svc.GravaInventarioAquisicao(0, pk, 3, 1, 1200, 1500, 12, New Date(2020, 6, 1), New Date(2021, 5, 31), 125, 300, True)
         Dim aq = svc.CarregaInventarioAquisicao(pk)
@@ -180,8 +175,7 @@ Public Class InventarioServiceTests
 
     <Fact>
     Public Sub GravaInventarioAlteracao_GuardaLinhaEDocumentos()
-        Dim msg As String = Nothing
-        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2020, 5, 6), msg).Pk_Inventario
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2020, 5, 6)).Pk_Inventario
         Dim cod As New I_CodAlteracao With {.Codigo = "GR", .Designacao = Tag} : cod.Save()
         Dim docs As New List(Of DTODocumento) From {New DTODocumento({7}, "a.pdf"), New DTODocumento({8, 9}, "b.pdf")}
 
@@ -208,8 +202,7 @@ Public Class InventarioServiceTests
     <Fact>
     Public Sub GravaInventarioAbate_EBloqueiosPeloAno()
         Ano(2391, True) : Ano(2392, False) : Ano(2393, Nothing)
-        Dim msg As String = Nothing
-        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2392, 1, 10), msg).Pk_Inventario
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(8, 12.5), New Date(2392, 1, 10)).Pk_Inventario
         Dim abPk = svc.CarregaInventarioAbate(pk).Pk_InventarioAbate
         Dim cod As New I_CodAbate With {.Codigo = "AB", .Designacao = Tag} : cod.Save()
 
@@ -258,9 +251,8 @@ Public Class InventarioServiceTests
     <Fact>
     Public Sub AtualizaDataInventariosIguais_MudaDataDosIguaisERegista()
         Dim cls = NovaClassificacao(5, 20)
-        Dim msg As String = Nothing
         Dim num = NovoNum()
-        Dim pks = {0, 1, 2}.Select(Function(d) Grava(0, num + d, Tag & "ig", cls, New Date(2019, 4, 5), msg).Pk_Inventario).ToList()
+        Dim pks = {0, 1, 2}.Select(Function(d) Grava(0, num + d, Tag & "ig", cls, New Date(2019, 4, 5)).Pk_Inventario).ToList()
         svc.GravaInventarioAlteracao(0, pks(1), 1, New Date(2019, 6, 1), 10, 5, 20, "teste")
         svc.GravaInventarioAbate(0, pks(2), 1, New Date(2020, 1, 1), 0, "", 0, "teste")
         Dim modelo As New Dto.DTOInventario With {.Data = New Date(2019, 4, 5), .Classificacao = "Desig " & Tag & "ig", .Nome = Tag & "ig", .Altura = 3, .Comprimento = 1, .Largura = 2,
@@ -283,8 +275,7 @@ Public Class InventarioServiceTests
 
     <Fact>
     Public Sub CorrigeAquisicoesEAbatesRepetidos_DesligaOsMaisAntigos()
-        Dim msg As String = Nothing
-        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today, msg).Pk_Inventario
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today).Pk_Inventario
         Dim aq0 = svc.CarregaInventarioAquisicao(pk).Pk_InventarioAquisicao
         Dim ab0 = svc.CarregaInventarioAbate(pk).Pk_InventarioAbate
         Dim aq1 As New I_InventarioAquisicao With {.Fk_Inventario = pk, .Valor = 7} : aq1.Save()
@@ -301,9 +292,8 @@ Public Class InventarioServiceTests
     <Fact>
     Public Sub Conferencias_GravaTrancaRegistaErrosECorrige()
         Dim l = NovoLocal()
-        Dim msg As String = Nothing
         Dim num = NovoNum()
-        Dim pk = Grava(0, num, Tag, NovaClassificacao(5, 20), Date.Today, msg, l(1)).Pk_Inventario
+        Dim pk = Grava(0, num, Tag, NovaClassificacao(5, 20), Date.Today, l(1)).Pk_Inventario
         Dim json = "[{""NumInv"":" & num & ",""Conf"":true},{""NumInv"":" & (num + 1) & ",""Conf"":false}]"
         Dim cf = svc.SaveConferenciaLog(0, 2394, l(0), l(1), l(2), l(3), "Sala", json, "teste")
         Assert.Equal(cf.PK_ConferenciasLog, svc.CarregaConferenciaLog(2394, l(0), l(1), l(2), l(3)).PK_ConferenciasLog)
@@ -329,8 +319,7 @@ Public Class InventarioServiceTests
 
     <Fact>
     Public Sub GuardaImagemInventario_LigaImagemAoBem()
-        Dim msg As String = Nothing
-        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today, msg).Pk_Inventario
+        Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today).Pk_Inventario
         Dim id = svc.GuardaImagemInventario(0, pk, {1, 2}, "teste")
         Assert.Equal(id, svc.CarregaInventarioPorPk(pk).FK_Imagem)
         Assert.Equal(id, svc.GuardaImagemInventario(id, pk, {3, 4, 5}, "teste"))
