@@ -38,23 +38,20 @@ Namespace MilaLia.Core
             Return cn
         End Function
 
-        Public Function ToMariaDb(connectionString As String) As String
+        Private Function ToMariaDb(connectionString As String) As String
             Dim src As New Data.Common.DbConnectionStringBuilder() With {.ConnectionString = connectionString}
             Dim dst As New MySqlConnectionStringBuilder() With {.AllowUserVariables = True, .ConvertZeroDateTime = True, .NoBackslashEscapes = True}
             For Each key As String In src.Keys
                 Dim value = CStr(src(key))
                 Select Case key.ToLowerInvariant()
-                    Case "server", "data source", "address", "addr", "network address"
-                        Dim parts = value.Replace("tcp:", "").Split(","c)
-                        dst.Server = parts(0)
+                    Case "server", "data source"
+                        dst.Server = value
                     Case "database", "initial catalog"
                         dst.Database = value
-                    Case "user id", "uid", "user"
+                    Case "user id"
                         dst.UserID = value
-                    Case "password", "pwd"
+                    Case "password"
                         dst.Password = value
-                    Case "connect timeout", "connection timeout"
-                        dst.ConnectionTimeout = CUInt(value)
                 End Select
             Next
             Return dst.ConnectionString

@@ -243,38 +243,20 @@ Namespace SubSonic
         End Function
     End Class
 
+    ''' <summary>Only made, never run, by the callers.</summary>
     Public Class StoredProcedure
-        Private ReadOnly name As String
-        Private ReadOnly provider As DataProvider
-
         Public Sub New(spName As String, provider As DataProvider, schemaName As String)
-            name = spName
-            Me.provider = provider
         End Sub
     End Class
 
+    ''' <summary>The repository hands these out; nothing is called on them.</summary>
     Public Class Update
-        Private ReadOnly table As TableSchema.Table
-
-        Friend Sub New(table As TableSchema.Table)
-            Me.table = table
-        End Sub
     End Class
 
     Public Class Insert
-        Private ReadOnly provider As DataProvider
-
-        Friend Sub New(provider As DataProvider)
-            Me.provider = provider
-        End Sub
     End Class
 
     Public Class Delete
-        Private ReadOnly provider As DataProvider
-
-        Friend Sub New(provider As DataProvider)
-            Me.provider = provider
-        End Sub
     End Class
 
     Public Interface ISubSonicRepository
@@ -313,15 +295,15 @@ Namespace SubSonic
         End Function
 
         Public Function Update(Of T As {New, RecordBase(Of T)})() As Update Implements ISubSonicRepository.Update
-            Return New Update(RecordBase(Of T).TableOf())
+            Return New Update()
         End Function
 
         Public Function Insert() As Insert Implements ISubSonicRepository.Insert
-            Return New Insert(provider)
+            Return New Insert()
         End Function
 
         Public Function Delete() As Delete Implements ISubSonicRepository.Delete
-            Return New Delete(provider)
+            Return New Delete()
         End Function
 
         Public Function Query() As InlineQuery Implements ISubSonicRepository.Query
