@@ -278,11 +278,18 @@ Public Class InventarioServiceTests
         Dim pk = Grava(0, NovoNum(), Tag, NovaClassificacao(5, 20), Date.Today).Pk_Inventario
         Dim aq0 = svc.CarregaInventarioAquisicao(pk).Pk_InventarioAquisicao
         Dim ab0 = svc.CarregaInventarioAbate(pk).Pk_InventarioAbate
+        Call New I_InventarioAquisicao With {.Fk_Inventario = pk, .Valor = 8}.Save()
+        Call New I_InventarioAbate With {.Fk_Inventario = pk, .Fk_CodAbate = 0}.Save()
         Dim aq1 As New I_InventarioAquisicao With {.Fk_Inventario = pk, .Valor = 7} : aq1.Save()
         Dim ab1 As New I_InventarioAbate With {.Fk_Inventario = pk, .Fk_CodAbate = 0} : ab1.Save()
 
-        svc.CorrigeAquisicoesRepetidas("teste")
-        svc.CorrigeAbatesRepetidos("teste")
+        ' a second run leaves the detached rows detached
+        For vez = 1 To 2
+            svc.CorrigeAquisicoesRepetidas("teste")
+            svc.CorrigeAbatesRepetidos("teste")
+        Next
+        Assert.Equal(1L, SQL.Q(BdItem.Inventario, "SELECT COUNT(*) FROM I_InventarioAquisicao WHERE Fk_Inventario = " & pk, SQL.EmptyParam).Rows(0)(0))
+        Assert.Equal(1L, SQL.Q(BdItem.Inventario, "SELECT COUNT(*) FROM I_InventarioAbate WHERE Fk_Inventario = " & pk, SQL.EmptyParam).Rows(0)(0))
         Assert.Equal(aq1.Pk_InventarioAquisicao, svc.CarregaInventarioAquisicao(pk).Pk_InventarioAquisicao)
         Assert.Equal(-pk, New I_InventarioAquisicao(aq0).Fk_Inventario)
         Assert.Equal(ab1.Pk_InventarioAbate, svc.CarregaInventarioAbate(pk).Pk_InventarioAbate)

@@ -30,7 +30,7 @@ Public Class UpgradeTests
     <Fact>
     Public Sub Actualiza_DeBaseVazia_ESegundaVezNadaMuda()
         ' a classification row in the early form (one-digit type and item), as an old school has it
-        SQL.X(BdItem.Inventario, "INSERT INTO I_ClassificacaoInventario (Classe, Tipo, Bem) VALUES ('105', '3', '7')", SQL.EmptyParam)
+        SQL.X(BdItem.Inventario, "INSERT INTO I_ClassificacaoInventario (Classe, Tipo, Bem, TaxaAmortizacao) VALUES ('105', '3', '7', 6.66)", SQL.EmptyParam)
         Dim upd As New BDsUpdater(7, {BdItem.Inventario})
         Assert.True(upd.Run(), upd.Erro)
         Assert.Equal("", upd.Erro)
@@ -39,7 +39,7 @@ Public Class UpgradeTests
         Assert.Equal("2010.001 2010.012 2015.002 2015.037", Q("SELECT CONCAT_WS(' ', MIN(Versao), MAX(CASE WHEN Versao < '2011' THEN Versao END), MIN(CASE WHEN Versao > '2011' THEN Versao END), MAX(Versao)) FROM D_Versao"))
         Assert.Equal("Alienação a título oneroso", Q("SELECT Designacao FROM I_CodAbate WHERE Pk_CodAbate = 1"))
         Assert.Equal(Now.Date, Q("SELECT CreatedOn FROM I_CodAquisicao WHERE Pk_CodAquisicao = 9"))
-        Assert.Equal("03 07 1050307", Q("SELECT CONCAT_WS(' ', Tipo, Bem, Classificacao) FROM I_ClassificacaoInventario WHERE Classe = '105'"))
+        Assert.Equal("03 07 1050307 15", Q("SELECT CONCAT_WS(' ', Tipo, Bem, Classificacao, VidaUtil) FROM I_ClassificacaoInventario WHERE Classe = '105'"))
         Assert.Equal("Edifícios escolares 2 20", Q("SELECT CONCAT_WS(' ', Designacao, TaxaAmortizacao, VidaUtil) FROM I_ClassificacaoInventario WHERE Classificacao = '3010101'"))
         Assert.Equal("Resolvido", Q("SELECT Descricao FROM I_Estado WHERE Sigla = 'R'"))
         Assert.Equal(CLng(Now.Year), Q("SELECT Ano FROM I_Ano WHERE Bloqueado = 0"))
@@ -48,6 +48,13 @@ Public Class UpgradeTests
         Dim antes = Contagens()
         Assert.True(New BDsUpdater(7, {BdItem.Inventario}).Run())
         Assert.Equal(antes, Contagens())
+    End Sub
+
+    <Fact>
+    Public Sub Actualiza_SegundaEscolaNaMesmaBase_TemAsSuasVersoes()
+        Assert.True(New BDsUpdater(21, {BdItem.Inventario}).Run())
+        Assert.True(New BDsUpdater(34, {BdItem.Inventario}).Run())
+        Assert.Equal(12L, Q("SELECT COUNT(*) FROM D_Versao WHERE FK_Escola = 34 AND Versao < '2011'"))
     End Sub
 
     <Fact>

@@ -350,7 +350,7 @@ Public Class ActualizacoesService
         sSQL = ""
         For Each dr As DataRow In dt.Rows
             Dim Pk_ClassificacaoInventario As Int32 = CInt(dr("Pk_ClassificacaoInventario"))
-            Dim TaxaAmortizacao As Int32 = dr.Try("TaxaAmortizacao", 0)
+            Dim TaxaAmortizacao As Double = dr.Try("TaxaAmortizacao", 0.0)
             If TaxaAmortizacao <> 0 Then
                 ' Useful life is 100 divided by the yearly rate: a rate of 20 gives 5, and a rate
                 ' of 33 gives 3.03, stored as 3. A zero rate is skipped because it would yield
@@ -469,10 +469,9 @@ Public Class ActualizacoesService
     ''' Returns True only when a new row was written.
     ''' </summary>
     Public Function GravaVersao(ByVal Versao As String) As Boolean
-        Dim sSQL As String = "SELECT Versao FROM D_Versao WHERE Versao = '" & Replace(Versao, "'", "''") & "'"
+        Dim sSQL As String = "SELECT Versao FROM D_Versao WHERE Versao = '" & Replace(Versao, "'", "''") & "' AND FK_Escola = " & Me.fkEscola
         Dim dt As DataTable = GetDataSet(ProviderName, sSQL).Tables(0)
-        ' The check matches the version text in any school's rows, not only fkEscola's. When the
-        ' version is already present, nothing is written and False is returned.
+        ' When the version is already present for fkEscola, nothing is written and False is returned.
         If dt.Rows.Count > 0 Then Return False
         sSQL = "INSERT INTO D_Versao (FK_Escola, Versao, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) "
         ' Style 105 reads the text as dd-mm-yyyy, so DateTime.Now must render day-first under the

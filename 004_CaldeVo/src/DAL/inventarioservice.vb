@@ -2541,7 +2541,7 @@ Namespace DAL
             ' The descending Pk inside each Fk_Inventario group puts the newest acquisition first
             ' in that item's list. The loop below keeps only the first entry of each list, so this
             ' order decides which row survives.
-            StrSql &= " ORDER BY " & I_InventarioAquisicao.Columns.Fk_Inventario & "," _
+            StrSql &= " WHERE " & I_InventarioAquisicao.Columns.Fk_Inventario & " > 0 ORDER BY " & I_InventarioAquisicao.Columns.Fk_Inventario & "," _
                 & I_InventarioAquisicao.Columns.Pk_InventarioAquisicao & " DESC"
 
             Dim dt As DataTable = SQL.Q(BD_ORIGEM.BDInventario, StrSql, SQL.EmptyParam)
@@ -2598,7 +2598,7 @@ Namespace DAL
                 .BuildSqlStatement
             ' The descending Pk makes the newest write-off the first entry per item, and that
             ' first entry is the one kept.
-            StrSql &= " ORDER BY " & I_InventarioAbate.Columns.Fk_Inventario & "," _
+            StrSql &= " WHERE " & I_InventarioAbate.Columns.Fk_Inventario & " > 0 ORDER BY " & I_InventarioAbate.Columns.Fk_Inventario & "," _
                 & I_InventarioAbate.Columns.Pk_InventarioAbate & " DESC"
 
             Dim dt As DataTable = SQL.Q(BD_ORIGEM.BDInventario, StrSql, SQL.EmptyParam)
