@@ -22,6 +22,8 @@
 ' 13. EXEC proc [args]                      -> CALL proc(args)
 ' 14. in CREATE/ALTER TABLE, before 6 and 7: [col] [type] -> [col] type; COLLATE SQL_..., CLUSTERED,
 '     [TEXTIMAGE_]ON [PRIMARY] -> dropped
+' 15. CREATE FUNCTION f(@p type) RETURNS t AS BEGIN RETURN x END -> CREATE FUNCTION f(p type) RETURNS t RETURN x
+' 16. CREATE PROCEDURE p AS BEGIN ... END  -> CREATE PROCEDURE p() BEGIN ... END
 ' Backslashes in strings are plain characters, as in SQL Server (NoBackslashEscapes here, NO_BACKSLASH_ESCAPES in my.cnf).
 ' GETDATE() and LEN() are functions of the stand-in database (stubs/mariadb/functions.sql).
 Imports System.Text.RegularExpressions
@@ -108,6 +110,13 @@ Namespace MilaLia.Core
             s = Regex.Replace(s, "\)\s+(?=(INSERT|UPDATE|DELETE|ALTER|CREATE)\s)", "); ", Opt)
             ' 13
             s = Regex.Replace(s, "^\s*EXEC(UTE)?\s+(?<p>[\w\.\[\]]+)(?<a>\s+[^;]*?)?\s*;?\s*$", "CALL ${p}(${a})", Opt)
+            ' 15
+            If Regex.IsMatch(s, "\bCREATE\s+FUNCTION\b", Opt) Then
+                s = Regex.Replace(s, "@(\w+)", "$1", Opt)
+                s = Regex.Replace(s, "\bAS\s+BEGIN\s+(RETURN\b.*?);?\s*END\s*;?\s*$", "$1", Opt)
+            End If
+            ' 16
+            s = Regex.Replace(s, "(\bCREATE\s+PROCEDURE\s+[\w\.\[\]]+)\s+AS\s+BEGIN\b", "$1() BEGIN", Opt)
             Return s
         End Function
 
