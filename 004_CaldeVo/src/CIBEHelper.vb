@@ -246,7 +246,7 @@ Friend MustInherit Class CIBEHelper
     ''' refuses to drop or alter a column that is still bound to a default.
     ''' </summary>
     Public Sub RemoveConstrainDoCampo(tabela As String, primeiras5LetrasDoCampo As String)
-        Dim query As String = "declare @name nvarchar(32), @sql nvarchar(1000)"
+        Dim query As String = "declare @name sysname, @sql nvarchar(1000)"
         query &= " select @name = O.name"
         query &= " from sysobjects AS O"
         query &= " left join sysobjects AS T"
