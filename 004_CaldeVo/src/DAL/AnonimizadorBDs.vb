@@ -75,11 +75,16 @@ Public Class AnonimizadorBDs
                 Continue For
             End If
 
-            If forcar OrElse (Not Me.JaCorreu(bd)) Then
-                ' The call comes first and uses And rather than AndAlso, so a failure on one
-                ' database never stops the rest from being processed.
-                cumul = Me.Anonimiza(bd) And cumul
-            End If
+            Try
+                If forcar OrElse (Not Me.JaCorreu(bd)) Then
+                    ' The call comes first and uses And rather than AndAlso, so a failure on one
+                    ' database never stops the rest from being processed.
+                    cumul = Me.Anonimiza(bd) And cumul
+                End If
+            Catch ex As Exception
+                cumul = False
+                Me._Erro &= Me.DaErroFormatado(bd, ex.ToString())
+            End Try
 
         Next
 
