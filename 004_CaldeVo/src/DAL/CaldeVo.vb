@@ -466,7 +466,7 @@ Namespace DAL
 								' value must have the property's exact type. With PK_Imagem = 5,
 								' an Integer 5 keeps the item, but a Long 5 compares unequal and
 								' the item is removed.
-								If Not (itemValue.Equals(condition.ParameterValue)) Then
+								If Not (Object.Equals(itemValue, condition.ParameterValue)) Then
 									' isMatched is set when the value differs, so True here means
 									' the item fails the condition and is dropped.
 									isMatched = True
@@ -895,7 +895,7 @@ Namespace DAL
 								' True means the value differs. Object.Equals needs the condition
 								' value to have the property's exact type, so an Integer 5 and a
 								' Long 5 do not match.
-								If Not (itemValue.Equals(condition.ParameterValue)) Then
+								If Not (Object.Equals(itemValue, condition.ParameterValue)) Then
 									isMatched = True
 								End If
 								Exit Select
