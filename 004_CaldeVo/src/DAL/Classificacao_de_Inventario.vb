@@ -38,7 +38,7 @@ Namespace DAL
                                 ' Object.Equals compares boxed values by type as well as value. A
                                 ' boxed Integer 3 does not equal a boxed Long 3, so ParameterValue
                                 ' must have the property's own type or the item is removed.
-                                If Not colvalue.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(colvalue, w.ParameterValue) Then
                                     compare = True
                                 End If
                         End Select
