@@ -32,9 +32,9 @@ Namespace DAL
                             Case Comparison.Equals
                                 ' Boxed values compare by type as well as value: an Integer 5
                                 ' against a Long 5 is not equal, so the item is removed. For a
-                                ' null string column val is Nothing, and calling Equals on it
-                                ' raises NullReferenceException.
-                                If Not val.Equals(whereClause.ParameterValue) Then
+                                ' null string column val is Nothing, which equals only a
+                                ' Nothing parameter.
+                                If Not System.Object.Equals(val, whereClause.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
