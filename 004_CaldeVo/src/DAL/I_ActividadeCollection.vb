@@ -22,7 +22,7 @@ Namespace DAL
                         Dim val As Object = prop.GetValue(item, Nothing)
                         Select Case whereClause.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(whereClause.ParameterValue) Then
+                                If Not Object.Equals(val, whereClause.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
