@@ -26,7 +26,7 @@ Namespace DAL
             ' Only Equals conditions can remove an item; every other comparison keeps it.
             Select Case where.Comparison
               Case SubSonic.Comparison.Equals
-                If Not val.Equals(where.ParameterValue) Then remove = True
+                If Not Object.Equals(val, where.ParameterValue) Then remove = True
             End Select
           End If
           If remove Then
