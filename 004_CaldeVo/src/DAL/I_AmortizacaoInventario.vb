@@ -53,7 +53,7 @@ Namespace DAL
                                 ' number. Nullable columns read as 0, 0.0 or 1/1/1900 when null,
                                 ' so a filter of Fk_Iventario = 0 also keeps rows whose
                                 ' Fk_Iventario is null.
-                                If Not (itemValue.Equals(where.ParameterValue)) Then
+                                If Not (Object.Equals(itemValue, where.ParameterValue)) Then
                                     remove = True
                                 End If
 
