@@ -41,7 +41,7 @@ Namespace DAL
                             Case Comparison.Equals
                                 ' Only Equals removes items. Boxed values must match in type as
                                 ' well as value.
-                                If Not (itemValue.Equals(where.ParameterValue)) Then
+                                If Not (Object.Equals(itemValue, where.ParameterValue)) Then
                                     remove = True
                                 End If
 
