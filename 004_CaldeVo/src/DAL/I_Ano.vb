@@ -567,7 +567,7 @@ Public Function Filter() As I_AnoLogCollection
                     ' comparison leaves the item in the collection.
                     Select Case column.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not propertyValue.Equals(column.ParameterValue) Then
+                            If Not Object.Equals(propertyValue, column.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
