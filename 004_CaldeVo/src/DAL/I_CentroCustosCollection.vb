@@ -36,7 +36,7 @@ Public Class I_CentroCustosCollection
                         ' an item. Equals also compares types, so an Integer 5 does not equal a
                         ' Long 5.
                         Case Comparison.Equals
-                            If Not val.Equals(condition.ParameterValue) Then
+                            If Not Object.Equals(val, condition.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select
