@@ -29,7 +29,7 @@ Namespace DAL
                         Dim colvalue As Object = pi.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case SubSonic.Comparison.Equals
-                                If Not colvalue.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(colvalue, w.ParameterValue) Then
                                     compare = True
                                 End If
                         End Select
