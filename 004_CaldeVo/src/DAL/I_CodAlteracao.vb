@@ -40,7 +40,7 @@ Namespace DAL
 							Case SubSonic.Comparison.Equals
 								' Object.Equals also compares types. A Pk_CodAlteracao of 5
 								' doesn't equal a Long parameter of 5, so that item is removed.
-								If Not val.Equals(whereItem.ParameterValue) Then
+								If Not Object.Equals(val, whereItem.ParameterValue) Then
 									toRemove = True
 								End If
 						End Select
