@@ -33,7 +33,7 @@ Namespace DAL
 						Dim val As Object = pi.GetValue(obj, Nothing)
 						Select Case whereItem.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(whereItem.ParameterValue) Then
+								If Not Object.Equals(val, whereItem.ParameterValue) Then
 									toRemove = True
 								End If
 						End Select
