@@ -44,7 +44,7 @@ Namespace DAL
                             Case Comparison.Equals
                                 ' Equals compares boxed values, so the types must match: an
                                 ' Integer 5 is not equal to a Long 5.
-                                If Not value.Equals(condition.ParameterValue) Then
+                                If Not Object.Equals(value, condition.ParameterValue) Then
                                     shouldRemove = True
                                 End If
 
