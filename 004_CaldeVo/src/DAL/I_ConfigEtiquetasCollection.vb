@@ -35,7 +35,7 @@ Namespace DAL
                         ' it in the list.
                         Select Case where.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(where.ParameterValue) Then
+                                If Not Object.Equals(val, where.ParameterValue) Then
                                     isMatch = True
                                 End If
                             Case Else
