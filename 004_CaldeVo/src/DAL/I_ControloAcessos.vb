@@ -29,14 +29,14 @@ Public Class I_ControloAcessosCollection
                 ' GetProperty gives Nothing for an unknown name.
                 Dim pi As PropertyInfo = item.GetType().GetProperty(w.ColumnName)
                 If pi.CanRead Then
-                    ' The property value must not be Nothing, since Equals is called on it.
+                    ' A property value of Nothing equals only a parameter value of Nothing.
                     Dim propVal As Object = pi.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
                             ' Object.Equals on boxed values also compares types. For example,
                             ' Integer 5 against a Long parameter 5 counts as unequal, and the item
                             ' is removed.
-                            If Not propVal.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(propVal, w.ParameterValue) Then
                                 isMatch = True
                             End If
                     End Select
