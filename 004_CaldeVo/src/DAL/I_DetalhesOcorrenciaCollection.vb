@@ -31,7 +31,7 @@ Namespace DAL
                         Case SubSonic.Comparison.Equals
 						    ' Object.Equals is type-sensitive, so a boxed Integer 5 does not equal
 						    ' a Long 5. ParameterValue must match the property's type.
-						    If Not propValue.Equals(w.ParameterValue) Then
+						    If Not Object.Equals(propValue, w.ParameterValue) Then
 							    remove = true
                             End If
                     End Select
