@@ -35,7 +35,7 @@ Namespace DAL
                                 Case Comparison.Equals
                                 ' Equals also compares types, so Integer 5 does not match String
                                 ' "5".
-                                If Not (val.[Equals](w.ParameterValue)) Then
+                                If Not (System.Object.[Equals](val, w.ParameterValue)) Then
                                     remove = True
                                 End If
                                 Exit Select
