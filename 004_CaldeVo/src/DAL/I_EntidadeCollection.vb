@@ -22,7 +22,7 @@ Public Class I_EntidadeCollection
                     Dim propValue As Object = prop.GetValue(item, Nothing)
                     Select Case column.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not propValue.Equals(column.ParameterValue) Then
+                            If Not Object.Equals(propValue, column.ParameterValue) Then
                                 filtered = True
                             End If
 
