@@ -31,7 +31,7 @@ Namespace DAL
                             Case Comparison.Equals
                                 ' Boxed Equals also compares types: Integer 5 does not equal Long
                                 ' 5.
-                                If Not val.Equals(clause.ParameterValue) Then
+                                If Not Object.Equals(val, clause.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
