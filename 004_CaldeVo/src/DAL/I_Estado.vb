@@ -39,7 +39,7 @@ Public Class I_EstadoCollection
                         Case Comparison.Equals
                             ' Object.Equals on boxed values needs matching types, so an Integer 5
                             ' does not match a Long 5.
-                            If Not propValue.Equals(wt.ParameterValue) Then
+                            If Not Object.Equals(propValue, wt.ParameterValue) Then
                                 shouldRemove = True
                             End If
 
