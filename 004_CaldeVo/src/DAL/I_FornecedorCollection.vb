@@ -33,7 +33,7 @@ Public Class I_FornecedorCollection
                         Case Comparison.Equals
                             ' Boxed Equals needs matching types, so Integer 5 and Long 5 compare
                             ' unequal.
-                            If Not propValue.Equals(wt.ParameterValue) Then
+                            If Not Object.Equals(propValue, wt.ParameterValue) Then
                                 shouldRemove = True
                             End If
 
