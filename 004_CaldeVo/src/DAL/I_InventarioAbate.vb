@@ -45,7 +45,7 @@ Namespace DAL
                                 ' DateTime properties give 0 or 1900-01-01, not Nothing, so a
                                 ' condition on that default also matches rows where the column is
                                 ' null.
-                                If Not val.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(val, w.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
