@@ -35,7 +35,7 @@ Namespace DAL
                         Select Case w.Comparison
                             Case Comparison.Equals
                                 ' The boxed values must match in type as well as value.
-                                If Not val.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(val, w.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
