@@ -33,7 +33,7 @@ Namespace DAL
                         Dim columnValue As Object = val.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case Comparison.Equals
-                                If Not columnValue.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(columnValue, w.ParameterValue) Then
                                     isMatch = True
                                 End If
                             Case Else
