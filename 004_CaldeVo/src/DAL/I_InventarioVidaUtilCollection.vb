@@ -39,7 +39,7 @@ namespace DAL
                                 ' Only Equals clauses can remove an item. Equals is
                                 ' type-sensitive, so ParameterValue must have the property's type,
                                 ' because a boxed Integer never equals a Long.
-                                If Not value.Equals(clause.ParameterValue) Then
+                                If Not System.Object.Equals(value, clause.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
