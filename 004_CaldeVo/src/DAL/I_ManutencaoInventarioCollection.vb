@@ -19,7 +19,7 @@ Public Class I_ManutencaoInventarioCollection
                     Dim colvalue As Object = _p.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If (Not colvalue.Equals(w.ParameterValue)) Then
+                            If (Not Object.Equals(colvalue, w.ParameterValue)) Then
                                 remove = True
                             End If
                     End Select
