@@ -32,7 +32,7 @@ Namespace DAL
                             ' An item is removed when any Equals clause fails. Comparisons other
                             ' than Equals never remove an item, and the collection is changed in
                             ' place.
-                            If not thisValue.Equals(whereClause.ParameterValue) Then isMatch = True
+                            If not Object.Equals(thisValue, whereClause.ParameterValue) Then isMatch = True
                         End Select
                     End If
                     If isMatch Then
