@@ -33,7 +33,7 @@ Namespace DAL
                             Case Comparison.Equals
                                 ' Boxed types must match: an Integer 5 does not equal a Long 5, so
                                 ' the item is removed.
-                                If Not value.Equals(whereClause.ParameterValue) Then
+                                If Not Object.Equals(value, whereClause.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
