@@ -28,7 +28,7 @@ Public Class I_PisoCollection
                     Select Case piso_wt.Comparison
 
                         Case SubSonic.Comparison.Equals
-                            If Not value.Equals(piso_wt.ParameterValue) Then
+                            If Not Object.Equals(value, piso_wt.ParameterValue) Then
                                 bRemove = True
                             End If
 
