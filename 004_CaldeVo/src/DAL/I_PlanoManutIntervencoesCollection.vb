@@ -27,7 +27,7 @@ Public Class I_PlanoManutIntervencoesCollection
                     Dim value As Object = pi.GetValue(item, Nothing)
                     Select Case whereExpression.Comparison
                         Case Comparison.Equals
-                            If Not value.Equals(whereExpression.ParameterValue) Then
+                            If Not Object.Equals(value, whereExpression.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
