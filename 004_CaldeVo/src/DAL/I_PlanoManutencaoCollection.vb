@@ -38,7 +38,7 @@ namespace DAL
                             Case Comparison.Equals
                                 ' Object.Equals compares boxed types too, so an Integer 5 does not
                                 ' match a Long 5.
-                                If Not compare.Equals(wh.ParameterValue) Then
+                                If Not Object.Equals(compare, wh.ParameterValue) Then
                                     bln = True
                                 End If
                                 Exit Select
