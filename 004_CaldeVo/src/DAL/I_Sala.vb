@@ -44,7 +44,7 @@ Public Class I_SalaCollection
                             ' Equals on a boxed value is type-sensitive. An Integer property
                             ' holding 3, compared with a Long parameter of 3, is not equal, so the
                             ' item is removed.
-                            If Not testVal.Equals(test.ParameterValue) Then
+                            If Not Object.Equals(testVal, test.ParameterValue) Then
                                 remove = True
                             End If
                         Case Else
