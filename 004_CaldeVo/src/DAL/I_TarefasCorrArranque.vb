@@ -38,7 +38,7 @@ Public Class I_TarefasCorrArranqueCollection
                             ' Equals compares the boxed runtime types, so the parameter must have
                             ' the property's type. For example, an Integer 5 never equals a Long
                             ' 5, and such an item is removed.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
