@@ -31,7 +31,7 @@ Public Class I_TipoDespesaAquisicaoCollection
                     ' property's exact type.
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
