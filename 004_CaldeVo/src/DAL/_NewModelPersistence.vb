@@ -32,7 +32,7 @@ Public Class _NewModelPersistenceCollection
                     Dim val As Object = propInfo.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
