@@ -62,6 +62,7 @@ Friend Class Update2015012
         Next
 
         For Each ln As String In lns
+            If ln.Trim.Length = 0 Then Continue For
             ' Each line holds code, designation and rate separated by tabs; the code is dotted as
             ' class.type.item.
             Dim ps() As String = ln.Split(vbTab)
