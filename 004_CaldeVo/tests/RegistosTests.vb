@@ -17,8 +17,15 @@ Public Class RegistosTests
         lido.Save("t")
         Assert.False(New I_Destaques(I_Destaques.Columns.Titulo, titulo).Mostrar)
 
+        ' A row whose Conteudo is NULL leaves the list when it is filtered on Conteudo.
+        I_Destaques.Insert(New Date(2024, 3, 2), titulo, Nothing, True, Now, "t", Now, "t", Now, "t")
+        Dim filtrada = New I_DestaquesCollection().Where(I_Destaques.Columns.Titulo, titulo).Load()
+        Assert.Equal(2, filtrada.Count)
+        Assert.Equal(pk, filtrada.Where(I_Destaques.Columns.Conteudo, "texto").Filter().Single().PK_Destaques)
+
         Assert.Equal(1, I_Destaques.Delete(pk))
         Assert.True(New I_Destaques(pk).IsNew)
+        I_Destaques.Delete(I_Destaques.Columns.Titulo, titulo)
     End Sub
 
 End Class

@@ -22,14 +22,14 @@ Public Class I_DestaquesCollection
             Dim item As I_Destaques = Me(i)
             For Each w As Where In Me.wheres
                 Dim isMatch As Boolean = False
-                ' ColumnName must name a public property of the item, and that property's value
-                ' must not be Nothing.
+                ' ColumnName must name a public property of the item. A value of Nothing equals
+                ' only a parameter value of Nothing.
                 Dim pi As PropertyInfo = item.GetType().GetProperty(w.ColumnName)
                 If pi.CanRead Then
                     Dim propVal As Object = pi.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not propVal.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(propVal, w.ParameterValue) Then
                                 isMatch = True
                             End If
                     End Select
