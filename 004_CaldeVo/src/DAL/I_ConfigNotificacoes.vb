@@ -43,7 +43,7 @@ Public Class I_ConfigNotificacoesCollection
                             ' Object.Equals also compares runtime types. A boxed Integer 5 does
                             ' not equal a Long 5, so the parameter value must have the property's
                             ' exact type.
-                            If Not value.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(value, Where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
