@@ -387,7 +387,7 @@ Public Class ActualizacoesService
 
     Private Sub PreencheTabelaI_ClassificacaoInventario()
 
-        ' The resource is split on CRLF only. Every line, including an empty last one, needs at
+        ' The resource is split on CRLF only. Blank lines are skipped; every other line needs at
         ' least five ';'-separated fields, or partes(4) throws and no row from the file is
         ' inserted.
         Dim linhas() As String = EmbededResourceLoader.LoadEmbeddedText("I_ClassificacaoInventario.txt").Split(New String() {vbCrLf}, StringSplitOptions.None)
@@ -399,6 +399,7 @@ Public Class ActualizacoesService
 
         Dim sSQL As String = ""
         For Each linha As String In linhas
+            If linha.Trim.Length = 0 Then Continue For
             Dim partes() As String = linha.Split(";"c)
             Dim Classe_ As String = partes(0)
             Dim Tipo_ As String = partes(1)
