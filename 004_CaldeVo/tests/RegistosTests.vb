@@ -1,4 +1,4 @@
-' Job 27: the generated record and list classes used directly by callers.
+' The generated record and list classes used directly by callers.
 Public Class RegistosTests
 
     <Fact>

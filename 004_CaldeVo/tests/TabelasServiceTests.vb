@@ -1,6 +1,6 @@
 Imports CaldeVo.DAL
 
-' Jobs 7-10: code tables, suppliers/responsible persons/places, entities/buildings/floors/rooms,
+' Code tables, suppliers/responsible persons/places, entities/buildings/floors/rooms,
 ' fiscal years and the school configuration, through DAL.InventarioService on rows made here.
 Public Class TabelasServiceTests
 

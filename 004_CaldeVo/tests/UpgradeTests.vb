@@ -1,4 +1,4 @@
-' Job: the database upgrade of a school (BDsUpdater) and the anonymisation it installs (AnonimizadorBDs).
+' The database upgrade of a school (BDsUpdater) and the anonymisation it installs (AnonimizadorBDs).
 ' Each test starts from the database as 004_CaldeVo/db creates it (or with no tables) and leaves it so,
 ' under the Portuguese culture the application runs in.
 Public Class UpgradeTests
