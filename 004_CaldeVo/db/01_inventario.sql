@@ -19,7 +19,7 @@ CREATE TABLE [D_Versao] (
     [ModifiedBy] VARCHAR(50) NULL
 );
 
--- DAL/I_Amortizacao.vb
+-- DAL/I_Actividade.vb
 CREATE TABLE [I_Actividade] (
     [Pk_Actividades] INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
     [Actividade] INT NULL,
@@ -29,7 +29,7 @@ CREATE TABLE [I_Actividade] (
     [ModifiedBy] VARCHAR(250) NULL
 );
 
--- DAL/I_Amortizacao.2.vb
+-- DAL/I_Amortizacao.vb
 CREATE TABLE [I_Amortizacao] (
     [PK_Amortizacao] BIGINT NOT NULL AUTO_INCREMENT PRIMARY KEY,
     [FkInventario] INT NULL,
