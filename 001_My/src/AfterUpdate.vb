@@ -23,7 +23,7 @@ Imports System.IO
         Dim asm = Reflection.Assembly.GetAssembly(tipo)
         ' Only types from the assembly declaring IUpdate are found; each needs a parameterless
         ' constructor.
-        Dim tipos = From nomeTipo In asm.GetTypes() Where tipo.IsAssignableFrom(nomeTipo) AndAlso Not nomeTipo.IsInterface
+        Dim tipos = From candidato In asm.GetTypes() Where tipo.IsAssignableFrom(candidato) AndAlso Not candidato.IsInterface
         Dim lista = New List(Of IUpdate)()
 
         For Each _tipo In tipos
