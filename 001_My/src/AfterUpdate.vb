@@ -35,9 +35,9 @@ Imports System.IO
 
         Dim query = lista.Select(Function(x) x.Version)
         ' Any duplicate version aborts the whole run before a single step executes.
-        Dim Teste As Boolean = query.Count <> query.Distinct().Count()
+        Dim temVersoesRepetidas As Boolean = query.Count <> query.Distinct().Count()
 
-        If (Teste) Then
+        If (temVersoesRepetidas) Then
             MsgBox("Há classes com o mesmo número de versão")
             Exit Sub
         End If
