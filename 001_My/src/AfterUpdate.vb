@@ -157,13 +157,13 @@ Public Class v02_versaoNewtonJSON
         Dim configSource = File.ReadAllText(path)
         Dim config = XDocument.Parse(configSource)
 
-        Dim dependentAssembly = config.Descendants("{urn:schemas-microsoft-com:asm.v1}dependentAssembly").Descendants().FirstOrDefault(Function(x) x.@name = "Newtonsoft.Json")
+        Dim assemblyIdentity = config.Descendants("{urn:schemas-microsoft-com:asm.v1}dependentAssembly").Descendants().FirstOrDefault(Function(x) x.@name = "Newtonsoft.Json")
 
         ' Atualiza o valor
-        If (dependentAssembly IsNot Nothing) Then
+        If (assemblyIdentity IsNot Nothing) Then
             ' Sets newVersion on the sibling elements after assemblyIdentity, which in a
             ' dependentAssembly is the bindingRedirect.
-            dependentAssembly.ElementsAfterSelf().@newVersion = "7.0.0.0"
+            assemblyIdentity.ElementsAfterSelf().@newVersion = "7.0.0.0"
         End If
 
         config.Save(path)
