@@ -70,11 +70,9 @@ namespace galnevex.SingleSession
             // Seconds since the Unix epoch, rounded; for example, with 1000 issued and 30 seconds,
             // Exp is 1030.
             long iat = (long)Math.Round((DateTime.UtcNow - utcDate).TotalSeconds);
-            var timeToExpire = expirationSeconds;
-            long exp = iat + timeToExpire;
-            long issuedAt = iat;
+            long exp = iat + expirationSeconds;
 
-            return new JsonWebTokenTimes() { Iat = issuedAt, Exp = exp };
+            return new JsonWebTokenTimes() { Iat = iat, Exp = exp };
         }
 
         private static JsonWebTokenTimes GetExpTime()
