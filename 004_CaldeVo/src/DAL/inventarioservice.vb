@@ -888,7 +888,7 @@ Namespace DAL
                 Amort.Data = inv.Data
                 Amort.Tipo = "Aquisição"
                 Amort.VidaUtil = cl.VidaUtil
-                Amort.Taxa = CDbl(cl.TaxaAmortizacao)
+                Amort.Taxa = cl.TaxaAmortizacao
                 Amort.Save()
             End If
 
@@ -934,7 +934,7 @@ Namespace DAL
             Amort.Fk_Iventario = Inv.Pk_Inventario
             Amort.Data = Inv.Data
             Amort.VidaUtil = cl.VidaUtil
-            Amort.Taxa = CDbl(cl.TaxaAmortizacao)
+            Amort.Taxa = cl.TaxaAmortizacao
             Amort.Save()
 
 
@@ -1312,7 +1312,7 @@ Namespace DAL
                 amort.Data = Data
                 amort.Tipo = "Aquisição"
                 amort.VidaUtil = para.VidaUtil
-                amort.Taxa = CDbl(para.TaxaAmortizacao)
+                amort.Taxa = para.TaxaAmortizacao
                 amort.Save()
             End If
 
@@ -1336,7 +1336,7 @@ Namespace DAL
             amort.Data = Data
             amort.Tipo = "Aquisição"
             amort.VidaUtil = para.VidaUtil
-            amort.Taxa = CDbl(para.TaxaAmortizacao)
+            amort.Taxa = para.TaxaAmortizacao
             amort.Save()
 
         End Sub
