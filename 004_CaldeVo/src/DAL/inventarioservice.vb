@@ -1306,13 +1306,13 @@ Namespace DAL
             ' An existing depreciation row is left as it is. Only missing ones are created from
             ' the classification's life and rate.
             If amort.IsNew Then
-                Dim para As DAL.I_ClassificacaoInventario = New I_ClassificacaoInventario(Fk_ClassificacaoInventario)
+                Dim cl As DAL.I_ClassificacaoInventario = New I_ClassificacaoInventario(Fk_ClassificacaoInventario)
 
                 amort.Fk_Iventario = Pk_Inventario
                 amort.Data = Data
                 amort.Tipo = "Aquisição"
-                amort.VidaUtil = para.VidaUtil
-                amort.Taxa = para.TaxaAmortizacao
+                amort.VidaUtil = cl.VidaUtil
+                amort.Taxa = cl.TaxaAmortizacao
                 amort.Save()
             End If
 
@@ -1330,13 +1330,13 @@ Namespace DAL
             ' and rate with the classification values.
             Dim amort As DAL.I_AmortizacaoInventario = New I_AmortizacaoInventario(I_AmortizacaoInventario.Columns.Fk_Iventario, Pk_Inventario)
 
-            Dim para As DAL.I_ClassificacaoInventario = New I_ClassificacaoInventario(Fk_ClassificacaoInventario)
+            Dim cl As DAL.I_ClassificacaoInventario = New I_ClassificacaoInventario(Fk_ClassificacaoInventario)
 
             amort.Fk_Iventario = Pk_Inventario
             amort.Data = Data
             amort.Tipo = "Aquisição"
-            amort.VidaUtil = para.VidaUtil
-            amort.Taxa = para.TaxaAmortizacao
+            amort.VidaUtil = cl.VidaUtil
+            amort.Taxa = cl.TaxaAmortizacao
             amort.Save()
 
         End Sub
@@ -1365,7 +1365,7 @@ Namespace DAL
 
             For Each rInv As DataRow In dtInv.Rows
 
-                Dim Pk_Inv As Integer = rInv.Try("FkInv", 0)
+                Dim FkInvAmort As Integer = rInv.Try("FkInv", 0)
                 'It's MISSING THE AMORTIZATION
                 Dim IdInv As Integer = rInv.Try("PkInv", 0)
                 Dim DataInv As Date = rInv.Try("DataAq", dataMinima)
@@ -1375,7 +1375,7 @@ Namespace DAL
                 dtoInv.Pk_Inventario = IdInv
                 dtoInv.Data = DataInv
                 dtoInv.Fk_ClassificacaoInventario = FkClassInv
-                If Pk_Inv = 0 Then
+                If FkInvAmort = 0 Then
                     ListaInvSemAmort.Add(dtoInv)
                 End If
             Next
@@ -2606,15 +2606,15 @@ Namespace DAL
             Dim DicLista As New Dictionary(Of Integer, List(Of Integer))
 
             For Each dr As DataRow In dt.Rows
-                Dim IdInvAq As Integer = dr.Try(I_InventarioAbate.Columns.Pk_InventarioAbate, 0)
-                Dim FkInvAq As Integer = dr.Try(I_InventarioAbate.Columns.Fk_Inventario, 0)
+                Dim IdInvAbate As Integer = dr.Try(I_InventarioAbate.Columns.Pk_InventarioAbate, 0)
+                Dim FkInvAbate As Integer = dr.Try(I_InventarioAbate.Columns.Fk_Inventario, 0)
 
-                If Not DicLista.ContainsKey(FkInvAq) Then
+                If Not DicLista.ContainsKey(FkInvAbate) Then
                     Dim lst As New List(Of Integer)
-                    lst.Add(IdInvAq)
-                    DicLista.Add(FkInvAq, lst)
+                    lst.Add(IdInvAbate)
+                    DicLista.Add(FkInvAbate, lst)
                 Else
-                    DicLista.Item(FkInvAq).Add(IdInvAq)
+                    DicLista.Item(FkInvAbate).Add(IdInvAbate)
                 End If
             Next
 
