@@ -1803,9 +1803,9 @@ Namespace DAL
                                             .LeftOuterJoin(I_Sala.PK_SalaColumn, I_Inventario.FK_SalaColumn) _
                                             .BuildSqlStatement)
 
-            Dim Cd1 As String = ""
+            Dim filtroAbates As String = ""
             If abates Then
-                Cd1 = " and (" & I_InventarioAbate.Columns.Fk_CodAbate & ">0) "
+                filtroAbates = " and (" & I_InventarioAbate.Columns.Fk_CodAbate & ">0) "
 
             End If
 
@@ -1827,7 +1827,7 @@ Namespace DAL
             End If
             Dim Procuras As String = pes
 
-            Dim vii As String = ""
+            Dim filtroNumeros As String = ""
             ' A start number of 0 or less turns the number range off. Reversed bounds are swapped.
             ' Example: 30 and 10 search 10 to 30.
             If ninicial <= 0 Then pornumero = False
@@ -1840,9 +1840,9 @@ Namespace DAL
                 End If
                 If ninicial < 0 Then ninicial = 0
 
-                vii = " and (" & I_Inventario.NumInventarioColumn.QualifiedName & ">=@ninicial and " & I_Inventario.NumInventarioColumn.QualifiedName & "<=@nfinal )"
+                filtroNumeros = " and (" & I_Inventario.NumInventarioColumn.QualifiedName & ">=@ninicial and " & I_Inventario.NumInventarioColumn.QualifiedName & "<=@nfinal )"
                 If nfinal <= 0 Then
-                    vii = " and (" & I_Inventario.NumInventarioColumn.QualifiedName & ">=@ninicial )"
+                    filtroNumeros = " and (" & I_Inventario.NumInventarioColumn.QualifiedName & ">=@ninicial )"
                 End If
             End If
 
@@ -1850,9 +1850,9 @@ Namespace DAL
 
             StrSql &= " " & I_Inventario.Columns.NumInventario & op & pos & " "
 
-            StrSql &= Cd1
+            StrSql &= filtroAbates
             StrSql &= dtas
-            StrSql &= vii
+            StrSql &= filtroNumeros
 
 
             Dim LstBd As New List(Of String)
