@@ -72,10 +72,7 @@ Namespace DAL
             ' use.
             Dim conf As I_Configuracao = New I_Configuracao(1)
             Dim ano As I_Ano = New I_Ano(conf.Fk_Ano)
-            Dim dtoAno As Dto.DTOAno
-
-            dtoAno = New Dto.DTOAno(ano.Pk_Ano, ano.Ano, ano.Fk_AnoLog, ano.Bloqueado)
-            Return dtoAno
+            Return New Dto.DTOAno(ano.Pk_Ano, ano.Ano, ano.Fk_AnoLog, ano.Bloqueado)
 
         End Function
 
@@ -199,8 +196,7 @@ Namespace DAL
         ''' <remarks></remarks>
         Public Function CarregaConfiguracoes() As DAL.I_Configuracao
 
-            Dim config As New DAL.I_Configuracao(1)
-            Return config
+            Return New DAL.I_Configuracao(1)
 
         End Function
 
@@ -1825,7 +1821,6 @@ Namespace DAL
                     & " or " & I_Sala.DescricaoColumn.QualifiedName & " like @Procura " _
                     & " or " & I_Inventario.NomeColumn.QualifiedName & " like @Procura ) and "
             End If
-            Dim Procuras As String = pes
 
             Dim filtroNumeros As String = ""
             ' A start number of 0 or less turns the number range off. Reversed bounds are swapped.
@@ -1846,7 +1841,7 @@ Namespace DAL
                 End If
             End If
 
-            StrSql &= " where " & Procuras & " "
+            StrSql &= " where " & pes & " "
 
             StrSql &= " " & I_Inventario.Columns.NumInventario & op & pos & " "
 
@@ -1964,9 +1959,7 @@ Namespace DAL
                                             .LeftOuterJoin(I_Sala.PK_SalaColumn, I_Inventario.FK_SalaColumn) _
                                             .BuildSqlStatement)
 
-            Dim s1 As String = " where " & I_Inventario.Columns.NumInventario & op & pos & " "
-
-            StrSql &= s1
+            StrSql &= " where " & I_Inventario.Columns.NumInventario & op & pos & " "
             ' An id of 0 or less means no filter at that level. Example: building 3 with floor and
             ' room 0 lists everything in building 3.
             If PK_Edificio > 0 Then
@@ -2065,9 +2058,7 @@ Namespace DAL
                                             .LeftOuterJoin(I_InventarioAbate.Fk_InventarioColumn, I_Inventario.Pk_InventarioColumn) _
                                             .BuildSqlStatement)
 
-            Dim s1 As String = " where " & I_Inventario.Columns.NumInventario & op & pos & " "
-
-            StrSql &= s1
+            StrSql &= " where " & I_Inventario.Columns.NumInventario & op & pos & " "
 
             ' All three ids must match exactly, zero included. Building 3, floor 0, room 0 lists
             ' only items recorded with no floor and no room.
@@ -2829,10 +2820,7 @@ Namespace DAL
                     .And(I_ConferenciasLog.Columns.Verificacoes).NotLike("") _
                     .ExecuteDataSet.Tables(0)
 
-            Dim totN As Integer = dt.Rows.Count
-
-
-            Return totN > 0
+            Return dt.Rows.Count > 0
 
         End Function
 
@@ -2845,10 +2833,7 @@ Namespace DAL
                     .And(I_ConferenciasLog.Columns.Verificacoes).NotLike("") _
                     .ExecuteDataSet.Tables(0)
 
-            Dim totN As Integer = dt.Rows.Count
-
-
-            Return totN > 0
+            Return dt.Rows.Count > 0
 
         End Function
 
@@ -2861,10 +2846,7 @@ Namespace DAL
                     .And(I_ConferenciasLog.Columns.Verificacoes).NotLike("") _
                     .ExecuteDataSet.Tables(0)
 
-            Dim totN As Integer = dt.Rows.Count
-
-
-            Return totN > 0
+            Return dt.Rows.Count > 0
 
         End Function
 
@@ -2877,10 +2859,7 @@ Namespace DAL
                     .And(I_ConferenciasLog.Columns.Verificacoes).NotLike("") _
                     .ExecuteDataSet.Tables(0)
 
-            Dim totN As Integer = dt.Rows.Count
-
-
-            Return totN > 0
+            Return dt.Rows.Count > 0
 
         End Function
 
