@@ -19,7 +19,7 @@ Public Class ActualizacoesService
     ''' Read once per instance from the data service registered as "Inventario"; every query in this
     ''' class uses it.
     ''' </summary>
-    Private ProviderName As String = DataService.GetInstance("Inventario").DefaultConnectionString
+    Private InventarioConnectionString As String = DataService.GetInstance("Inventario").DefaultConnectionString
     Private fkEscola As Int32
 
     Private _Datas As List(Of DateTime)
@@ -194,7 +194,7 @@ Public Class ActualizacoesService
             sSQL &= "[Pk_Documento] ASC"
             sSQL &= ") ON [PRIMARY]"
             sSQL &= ") ON [PRIMARY] TEXTIMAGE_ON [PRIMARY]"
-            ExecuteSQL(ProviderName, sSQL)
+            ExecuteSQL(InventarioConnectionString, sSQL)
         End If
 
         CriaTabela("I_AmortizacaoInventario")
@@ -208,7 +208,7 @@ Public Class ActualizacoesService
         Dim sSQL As String = "SELECT * FROM I_CodAbate"
         ' Seeds only an empty table, so running this step again adds nothing. A table with any
         ' rows at all, even an incomplete set, is left as it is.
-        If UtilService.GetDataSet(ProviderName, sSQL).Tables(0).Rows.Count = 0 Then
+        If UtilService.GetDataSet(InventarioConnectionString, sSQL).Tables(0).Rows.Count = 0 Then
             ' IDENTITY_INSERT lets the seed use fixed keys instead of generated ones. It is
             ' switched OFF at the end of the batch because SQL Server allows it ON for only one
             ' table per session.
@@ -230,14 +230,14 @@ Public Class ActualizacoesService
             sSQL &= "INSERT INTO [dbo].[I_CodAbate] ([Pk_CodAbate], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (8, N'08', N'Outros', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
             sSQL &= " SET IDENTITY_INSERT [dbo].[I_CodAbate] OFF"
-            ExecuteSQL(ProviderName, sSQL)
+            ExecuteSQL(InventarioConnectionString, sSQL)
         End If
 
         ' --------------------------------------------
         ' Preenche tabela I_CodAlteracao
         ' --------------------------------------------
         sSQL = "SELECT * FROM I_CodAlteracao"
-        If UtilService.GetDataSet(ProviderName, sSQL).Tables(0).Rows.Count = 0 Then
+        If UtilService.GetDataSet(InventarioConnectionString, sSQL).Tables(0).Rows.Count = 0 Then
             sSQL = "SET IDENTITY_INSERT [dbo].[I_CodAlteracao] ON "
             sSQL &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (1, N'AV', N'Acréscimo de vida útil', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
@@ -248,14 +248,14 @@ Public Class ActualizacoesService
             sSQL &= "INSERT INTO [dbo].[I_CodAlteracao] ([Pk_CodAlteracao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (4, N'VE', N'Valorização excepcional, por razões de mercado', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
             sSQL &= " SET IDENTITY_INSERT [dbo].[I_CodAlteracao] OFF"
-            ExecuteSQL(ProviderName, sSQL)
+            ExecuteSQL(InventarioConnectionString, sSQL)
         End If
 
         ' --------------------------------------------
         ' Preenche tabela I_CodAquisicao
         ' --------------------------------------------
         sSQL = "SELECT * FROM I_CodAquisicao"
-        If UtilService.GetDataSet(ProviderName, sSQL).Tables(0).Rows.Count = 0 Then
+        If UtilService.GetDataSet(InventarioConnectionString, sSQL).Tables(0).Rows.Count = 0 Then
             sSQL = "SET IDENTITY_INSERT [dbo].[I_CodAquisicao] ON "
             sSQL &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (1, N'01', N'Aquisição compra', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
@@ -276,14 +276,14 @@ Public Class ActualizacoesService
             sSQL &= "INSERT INTO [dbo].[I_CodAquisicao] ([Pk_CodAquisicao], [Codigo], [Designacao], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (9, N'09', N'Outros', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
             sSQL &= "SET IDENTITY_INSERT [dbo].[I_CodAquisicao] OFF"
-            ExecuteSQL(ProviderName, sSQL)
+            ExecuteSQL(InventarioConnectionString, sSQL)
         End If
 
         ' --------------------------------------------
         ' Preenche tabela I_Actividade
         ' --------------------------------------------
         sSQL = "SELECT * FROM I_Actividade"
-        If UtilService.GetDataSet(ProviderName, sSQL).Tables(0).Rows.Count = 0 Then
+        If UtilService.GetDataSet(InventarioConnectionString, sSQL).Tables(0).Rows.Count = 0 Then
             sSQL = "SET IDENTITY_INSERT [dbo].[I_Actividade] ON "
             sSQL &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (1, 191, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
@@ -304,14 +304,14 @@ Public Class ActualizacoesService
             sSQL &= "INSERT INTO [dbo].[I_Actividade] ([Pk_Actividades], [Actividade], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (9, 199, '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
             sSQL &= " SET IDENTITY_INSERT [dbo].[I_Actividade] OFF"
-            ExecuteSQL(ProviderName, sSQL)
+            ExecuteSQL(InventarioConnectionString, sSQL)
         End If
 
         ' --------------------------------------------
         ' Preenche tabela I_TipoDespesaAquisicao
         ' --------------------------------------------
         sSQL = "SELECT * FROM I_TipoDespesaAquisicao"
-        If UtilService.GetDataSet(ProviderName, sSQL).Tables(0).Rows.Count = 0 Then
+        If UtilService.GetDataSet(InventarioConnectionString, sSQL).Tables(0).Rows.Count = 0 Then
             sSQL = "SET IDENTITY_INSERT [dbo].[I_TipoDespesaAquisicao] ON "
             sSQL &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (1, N'Custo Aquisição', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
@@ -322,7 +322,7 @@ Public Class ActualizacoesService
             sSQL &= "INSERT INTO [dbo].[I_TipoDespesaAquisicao] ([Pk_TipoDespesaAquisicao], [Descricao], [CreatedOn], [CreatedBy]) "
             sSQL &= "VALUES (4, N'Despesas Incluidas', '" & Now.Date.ToString("yyyyMMdd") & "', N'INOVAR-MIRETEC') "
             sSQL &= " SET IDENTITY_INSERT [dbo].[I_TipoDespesaAquisicao] OFF"
-            ExecuteSQL(ProviderName, sSQL)
+            ExecuteSQL(InventarioConnectionString, sSQL)
         End If
 
     End Sub
@@ -337,7 +337,7 @@ Public Class ActualizacoesService
             sSQL &= "ALTER TABLE I_Configuracao ADD Telefone nvarchar(250) "
             sSQL &= "ALTER TABLE I_Configuracao ADD FAX nvarchar(250) "
             sSQL &= "ALTER TABLE I_Configuracao ADD EMail nvarchar(250)"
-            ExecuteSQL(ProviderName, sSQL)
+            ExecuteSQL(InventarioConnectionString, sSQL)
         End If
     End Sub
 
@@ -346,7 +346,7 @@ Public Class ActualizacoesService
         ' Preenche campo I_ClassificacaoInventario.VidaUtil
         ' --------------------------------------------
         Dim sSQL As String = "SELECT * FROM I_ClassificacaoInventario"
-        Dim dt As DataTable = GetDataSet(ProviderName, sSQL).Tables(0)
+        Dim dt As DataTable = GetDataSet(InventarioConnectionString, sSQL).Tables(0)
         sSQL = ""
         For Each dr As DataRow In dt.Rows
             Dim Pk_ClassificacaoInventario As Int32 = CInt(dr("Pk_ClassificacaoInventario"))
@@ -362,13 +362,13 @@ Public Class ActualizacoesService
             End If
         Next
         ' All updates go in one batch, and nothing is executed when no row has a non-zero rate.
-        If sSQL <> "" Then ExecuteSQL(ProviderName, sSQL)
+        If sSQL <> "" Then ExecuteSQL(InventarioConnectionString, sSQL)
 
         ' --------------------------------------------
         ' Preenche campo I_AmortizacaoInventario.VidaUtil
         ' --------------------------------------------
         sSQL = "SELECT * FROM I_AmortizacaoInventario"
-        Dim dt2 As DataTable = GetDataSet(ProviderName, sSQL).Tables(0)
+        Dim dt2 As DataTable = GetDataSet(InventarioConnectionString, sSQL).Tables(0)
         sSQL = ""
         For Each dr As DataRow In dt2.Rows
             Dim Pk_AmortizacaoInventario As Int32 = CInt(dr("Pk_AmortizacaoInventario"))
@@ -381,7 +381,7 @@ Public Class ActualizacoesService
                 sSQL &= "UPDATE I_AmortizacaoInventario SET VidaUtil = " & VidaUtil & " WHERE Pk_AmortizacaoInventario = " & Pk_AmortizacaoInventario & "; "
             End If
         Next
-        If sSQL <> "" Then ExecuteSQL(ProviderName, sSQL)
+        If sSQL <> "" Then ExecuteSQL(InventarioConnectionString, sSQL)
 
     End Sub
 
@@ -434,7 +434,7 @@ Public Class ActualizacoesService
         Next
         ' Every row goes in one batch, so a failure in any statement stops the statements after
         ' it.
-        ExecuteSQL(ProviderName, sSQL)
+        ExecuteSQL(InventarioConnectionString, sSQL)
 
     End Sub
 
@@ -447,20 +447,20 @@ Public Class ActualizacoesService
         ' Each column has its own check, so a step stopped midway adds only what is missing when
         ' it runs again.
         If VerificaExisteCampoTabela("I_Inventario", "FK_Edificio") = False Then
-            ExecuteSQL(ProviderName, "ALTER TABLE I_Inventario ADD FK_Edificio INT NULL")
+            ExecuteSQL(InventarioConnectionString, "ALTER TABLE I_Inventario ADD FK_Edificio INT NULL")
         End If
         If VerificaExisteCampoTabela("I_Inventario", "FK_Piso") = False Then
-            ExecuteSQL(ProviderName, "ALTER TABLE I_Inventario ADD FK_Piso INT NULL")
+            ExecuteSQL(InventarioConnectionString, "ALTER TABLE I_Inventario ADD FK_Piso INT NULL")
         End If
         If VerificaExisteCampoTabela("I_Inventario", "FK_Sala") = False Then
-            ExecuteSQL(ProviderName, "ALTER TABLE I_Inventario ADD FK_Sala INT NULL")
+            ExecuteSQL(InventarioConnectionString, "ALTER TABLE I_Inventario ADD FK_Sala INT NULL")
         End If
 
         If VerificaExisteCampoTabela("I_Inventario", "NumFactura") = False Then
-            ExecuteSQL(ProviderName, "ALTER TABLE I_Inventario ADD NumFactura VARCHAR(250) NULL")
+            ExecuteSQL(InventarioConnectionString, "ALTER TABLE I_Inventario ADD NumFactura VARCHAR(250) NULL")
         End If
         If VerificaExisteCampoTabela("I_Inventario", "FK_Imagem") = False Then
-            ExecuteSQL(ProviderName, "ALTER TABLE I_Inventario ADD FK_Imagem INT NULL")
+            ExecuteSQL(InventarioConnectionString, "ALTER TABLE I_Inventario ADD FK_Imagem INT NULL")
         End If
     End Sub
 
@@ -471,14 +471,14 @@ Public Class ActualizacoesService
     ''' </summary>
     Public Function GravaVersao(ByVal Versao As String) As Boolean
         Dim sSQL As String = "SELECT Versao FROM D_Versao WHERE Versao = '" & Replace(Versao, "'", "''") & "' AND FK_Escola = " & Me.fkEscola
-        Dim dt As DataTable = GetDataSet(ProviderName, sSQL).Tables(0)
+        Dim dt As DataTable = GetDataSet(InventarioConnectionString, sSQL).Tables(0)
         ' When the version is already present for fkEscola, nothing is written and False is returned.
         If dt.Rows.Count > 0 Then Return False
         sSQL = "INSERT INTO D_Versao (FK_Escola, Versao, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) "
         ' Style 105 reads the text as dd-mm-yyyy, so DateTime.Now must render day-first under the
         ' current culture for the conversion to succeed.
         sSQL &= "VALUES (" & Me.fkEscola & ", '" & Replace(Versao, "'", "''") & "', CONVERT(DATETIME,'" & DateTime.Now() & "',105), '', CONVERT(DATETIME,'" & DateTime.Now() & "',105), '' )"
-        ExecuteSQL(ProviderName, sSQL)
+        ExecuteSQL(InventarioConnectionString, sSQL)
         Return True
     End Function
 
@@ -494,7 +494,7 @@ Public Class ActualizacoesService
         Dim sSQL As String = "SELECT CASE WHEN (MAX(Versao) IS NULL) THEN 0 ELSE MAX(CAST(REPLACE(Versao, '.', '') AS INT)) END AS Versao "
         sSQL &= "FROM D_Versao "
         sSQL &= "WHERE (FK_Escola = " & IDEscola & ") "
-        Dim ds As DataSet = GetDataSet(ProviderName, sSQL)
+        Dim ds As DataSet = GetDataSet(InventarioConnectionString, sSQL)
         If ds.Tables(0).Rows.Count = 0 Then Return 0
         Return CInt(ds.Tables(0).Rows(0).Item(0))
     End Function
@@ -526,7 +526,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_AmortizacaoInventario] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "D_Versao"
                     sSQL = "CREATE TABLE [dbo].[D_Versao]("
                     sSQL &= "[PK_Versao] [int] IDENTITY(1,1) NOT NULL, "
@@ -541,7 +541,7 @@ Public Class ActualizacoesService
                     sSQL &= "[PK_Versao] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Ano"
                     sSQL = "CREATE TABLE [dbo].[I_Ano]("
                     sSQL &= "[Pk_Ano] [int] IDENTITY(1,1) NOT NULL, "
@@ -557,7 +557,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_Ano] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                     sSQL = ""
                     ' Adds one row per year from 2000 through the current year, Now.Year − 2000 +
                     ' 1 rows in all, with only Ano set.
@@ -565,7 +565,7 @@ Public Class ActualizacoesService
                     For n As Int32 = 2000 To ano
                         sSQL &= "INSERT INTO [dbo].[I_ANO] ([Ano]) VALUES (" & n & ") "
                     Next
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_AnoLog"
                     sSQL = "CREATE TABLE [dbo].[I_AnoLog]("
                     sSQL &= "[Pk_AnoLog] [int] IDENTITY(1,1) NOT NULL, "
@@ -581,7 +581,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_AnoLog] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Configuracao"
                     sSQL = "CREATE TABLE [dbo].[I_Configuracao]("
                     sSQL &= "[Pk_Configuaracao] [int] IDENTITY(1,1) NOT NULL, "
@@ -604,13 +604,13 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_Configuaracao] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                     ' preenche I_Configuracao
                     sSQL = "SET IDENTITY_INSERT [dbo].[I_Configuracao] ON "
                     sSQL &= "INSERT INTO [dbo].[I_Configuracao] ([Pk_Configuaracao], [NomeEscola], [CodEscola], [Director], [CoordenadorTecnico], [Indice100], [Fk_Ano], [CreatedOn], [CreatedBy], [ModifiedOn], [ModifiedBy]) "
                     sSQL &= "VALUES (1, N'', N'', N'', N'', 0, 0, NULL, NULL, NULL, NULL) "
                     sSQL &= "SET IDENTITY_INSERT [dbo].[I_Configuracao] OFF"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_ClassificacaoInventario"
                     sSQL = "CREATE TABLE [dbo].[I_ClassificacaoInventario]("
                     sSQL &= "[Pk_ClassificacaoInventario] [int] IDENTITY(1,1) NOT NULL, "
@@ -630,7 +630,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_ClassificacaoInventario] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                     ' Classification rows are loaded only right after the table is created,
                     ' because CriaTabela returns early for an existing table.
                     PreencheTabelaI_ClassificacaoInventario()
@@ -648,7 +648,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_CodAbate] ASC "
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_CodAlteracao"
                     sSQL = "CREATE TABLE [dbo].[I_CodAlteracao]("
                     sSQL &= "[Pk_CodAlteracao] [int] IDENTITY(1,1) NOT NULL, "
@@ -663,7 +663,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_CodAlteracao] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_CodAquisicao"
                     sSQL = "CREATE TABLE [dbo].[I_CodAquisicao]("
                     sSQL &= "[Pk_CodAquisicao] [int] IDENTITY(1,1) NOT NULL, "
@@ -678,7 +678,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_CodAquisicao] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Actividade"
                     sSQL = "CREATE TABLE [dbo].[I_Actividade]("
                     sSQL &= "[Pk_Actividades] [int] IDENTITY(1,1) NOT NULL, "
@@ -692,7 +692,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_Actividades] ASC "
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Fornecedor"
                     sSQL = "CREATE TABLE [dbo].[I_Fornecedor]("
                     sSQL &= "[Pk_Fornecedor] [int] IDENTITY(1,1) NOT NULL, "
@@ -707,7 +707,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_Fornecedor] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Inventario"
                     sSQL = "CREATE TABLE [dbo].[I_Inventario]("
                     sSQL &= "[Pk_Inventario] [int] IDENTITY(1,1) NOT NULL, "
@@ -738,7 +738,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_Inventario] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Local"
                     sSQL = "CREATE TABLE [dbo].[I_Local]("
                     sSQL &= "[Pk_Local] [int] IDENTITY(1,1) NOT NULL, "
@@ -753,7 +753,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_Local] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Responsavel"
                     sSQL = "CREATE TABLE [dbo].[I_Responsavel]("
                     sSQL &= "[Pk_Responsavel] [int] IDENTITY(1,1) NOT NULL, "
@@ -768,7 +768,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_Responsavel] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_InventarioAbate"
                     sSQL = "CREATE TABLE [dbo].[I_InventarioAbate]("
                     sSQL &= "[Pk_InventarioAbate] [int] IDENTITY(1,1) NOT NULL, "
@@ -786,7 +786,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_InventarioAbate] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_InventarioAlteracao"
                     sSQL = "CREATE TABLE [dbo].[I_InventarioAlteracao]("
                     sSQL &= "[Pk_InventarioAlteracao] [int] IDENTITY(1,1) NOT NULL, "
@@ -805,7 +805,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_InventarioAlteracao] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
 
                 Case "I_InventarioAquisicao"
                     sSQL = "CREATE TABLE [dbo].[I_InventarioAquisicao]("
@@ -826,7 +826,7 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_InventarioAquisicao] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
 
                 Case "I_TipoDespesaAquisicao"
                     sSQL = "CREATE TABLE [dbo].[I_TipoDespesaAquisicao]("
@@ -841,20 +841,20 @@ Public Class ActualizacoesService
                     sSQL &= "[Pk_TipoDespesaAquisicao] ASC"
                     sSQL &= ") ON [PRIMARY]"
                     sSQL &= ") ON [PRIMARY]"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
 
                 Case "I_Edificio"
                     sSQL = "CREATE TABLE [dbo].[" & NomeTabela & "] (PK_Edificio INT IDENTITY PRIMARY KEY, Descricao VARCHAR(255) NULL, CreatedOn DATETIME NULL, CreatedBy VARCHAR(50) NULL, ModifiedOn DATETIME NULL, ModifiedBy VARCHAR(50) NULL)"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Piso"
                     sSQL = "CREATE TABLE [dbo].[" & NomeTabela & "] (PK_Piso INT IDENTITY PRIMARY KEY, Descricao VARCHAR(255) NULL, CreatedOn DATETIME NULL, CreatedBy VARCHAR(50) NULL, ModifiedOn DATETIME NULL, ModifiedBy VARCHAR(50) NULL)"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Sala"
                     sSQL = "CREATE TABLE [dbo].[" & NomeTabela & "] (PK_Sala INT IDENTITY PRIMARY KEY, Descricao VARCHAR(255) NULL, CreatedOn DATETIME NULL, CreatedBy VARCHAR(50) NULL, ModifiedOn DATETIME NULL, ModifiedBy VARCHAR(50) NULL)"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
                 Case "I_Imagem"
                     sSQL = "CREATE TABLE [dbo].[" & NomeTabela & "] (PK_Imagem INT IDENTITY PRIMARY KEY, Imagem Image NULL, CreatedOn DATETIME NULL, CreatedBy VARCHAR(50) NULL, ModifiedOn DATETIME NULL, ModifiedBy VARCHAR(50) NULL)"
-                    ExecuteSQL(ProviderName, sSQL)
+                    ExecuteSQL(InventarioConnectionString, sSQL)
             End Select
         Catch ex As Exception
             ' Errors are logged and not rethrown. The caller carries on, and FazActualizacoes
@@ -870,7 +870,7 @@ Public Class ActualizacoesService
         ' count.
         sSQL &= "WHERE TABLE_TYPE = 'BASE TABLE' AND TABLE_NAME = '" & Replace(nomeTabela, "'", "''") & "' "
         sSQL &= "ORDER BY TABLE_TYPE "
-        Dim ds As DataSet = GetDataSet(ProviderName, sSQL)
+        Dim ds As DataSet = GetDataSet(InventarioConnectionString, sSQL)
         Return (ds.Tables(0).Rows.Count > 0)
     End Function
 
@@ -882,7 +882,7 @@ Public Class ActualizacoesService
         sSQL &= "FROM INFORMATION_SCHEMA.COLUMNS "
         sSQL &= "WHERE (TABLE_NAME = '" & Replace(nomeTabela, "'", "''") & "') AND (COLUMN_NAME = '" & Replace(Campo, "'", "''") & "') "
         Try
-            Dim ds As DataSet = GetDataSet(ProviderName, sSQL)
+            Dim ds As DataSet = GetDataSet(InventarioConnectionString, sSQL)
             Return (ds.Tables(0).Rows.Count > 0)
         Catch ex As Exception
             ' When the lookup itself fails, the column is reported as present, so callers skip
