@@ -900,14 +900,14 @@ Public Class ActualizacoesService
     Private Sub EscreveLogErro(ByVal Tipo As String, ByVal Erro As String)
         ' The event log gets a one-line message. The list gets the same details, with blank lines
         ' between the heading and the error text.
-        Dim a As String = CStr(Now) & " // " & Tipo & " // " & Erro
-        Dim b As String = CStr(Now) & " » CIBE - " & Tipo & vbCrLf & vbCrLf & Erro
+        Dim mensagemEventLog As String = CStr(Now) & " // " & Tipo & " // " & Erro
+        Dim mensagemLista As String = CStr(Now) & " » CIBE - " & Tipo & vbCrLf & vbCrLf & Erro
 
         ' mete mensagem no log do windows
-        WriteToEventLog(a, "CIBE")
+        WriteToEventLog(mensagemEventLog, "CIBE")
 
         ' Adiciona mensagem à lista de erros actualizações do serviço local
-        ListaErrosActualizacaoWeb.Add(b)
+        ListaErrosActualizacaoWeb.Add(mensagemLista)
 
     End Sub
 
