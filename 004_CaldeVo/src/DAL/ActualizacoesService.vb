@@ -561,8 +561,7 @@ Public Class ActualizacoesService
                     sSQL = ""
                     ' Adds one row per year from 2000 through the current year, Now.Year − 2000 +
                     ' 1 rows in all, with only Ano set.
-                    Dim ano As Int32 = Now.Year
-                    For n As Int32 = 2000 To ano
+                    For n As Int32 = 2000 To Now.Year
                         sSQL &= "INSERT INTO [dbo].[I_ANO] ([Ano]) VALUES (" & n & ") "
                     Next
                     ExecuteSQL(InventarioConnectionString, sSQL)
