@@ -81,8 +81,8 @@ Friend Class Update2015002
     Public Sub VerificaAmortizacaoInventario(Pk_Inventario As Integer, Data As Date, Fk_ClassificacaoInventario As Integer, VidaUtil As Integer, TaxaAmortizacao As Double, DcIdsAmort As Dictionary(Of Integer, Integer))
         If Not DcIdsAmort.ContainsKey(Pk_Inventario) Then
             'amortização inexistente criada
-            Dim a As New DAL.I_AmortizacaoInventario
-            With a
+            Dim amort As New DAL.I_AmortizacaoInventario
+            With amort
                 .Fk_Iventario = Pk_Inventario
                 .Data = Data
                 .Tipo = "Aquisição"
@@ -112,7 +112,7 @@ Friend Class Update2015002
         Dim DataAmortPorOmissao As New DateTime(1900, 1, 1)
         For Each dr As DataRow In dt.Rows
 
-            Dim PkAmort As Integer = dr.Try("FkInv", 0)
+            Dim FkInvAmort As Integer = dr.Try("FkInv", 0)
             Dim PkInv As Integer = dr.Try("PkInv", 0)
             Dim DataAmort As Date = dr.Try("DataAq", DataAmortPorOmissao)
             Dim Fk_ClassificaoInventario As Integer = dr.Try("Fk_ClassificacaoInventario", 0)
@@ -121,7 +121,7 @@ Friend Class Update2015002
             Inv.Data = DataAmort
             Inv.Fk_ClassificacaoInventario = Fk_ClassificaoInventario
 
-            If PkAmort = 0 Then
+            If FkInvAmort = 0 Then
                 ls.Add(Inv)
             End If
         Next
