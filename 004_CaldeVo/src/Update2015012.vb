@@ -34,9 +34,9 @@ Friend Class Update2015012
         ' GetCallingAssembly returns the assembly of the method that called ChildRun, so the
         ' resource must be embedded there as "CaldeVo.Class_bens_imoveis.tsv". If it is absent, the
         ' update does nothing.
-        Dim ns As Reflection.Assembly = Reflection.Assembly.GetCallingAssembly
+        Dim asm As Reflection.Assembly = Reflection.Assembly.GetCallingAssembly
         Dim txt As String = ""
-        Using stream As IO.Stream = ns.GetManifestResourceStream("CaldeVo.Class_bens_imoveis.tsv")
+        Using stream As IO.Stream = asm.GetManifestResourceStream("CaldeVo.Class_bens_imoveis.tsv")
             If stream Is Nothing Then
                 Return
             Else
@@ -55,9 +55,9 @@ Friend Class Update2015012
         Dim sql As String = "SELECT Classificacao FROM I_ClassificacaoInventario"
         Dim dt As DataTable = Q([Shared].BdItem.Inventario, sql, EmptyParam)
         For Each dr As DataRow In dt.Rows
-            Dim i As String = dr.Try("Classificacao", "")
-            If dc.ContainsKey(i) = False Then
-                dc.Add(i, i)
+            Dim classificacaoExistente As String = dr.Try("Classificacao", "")
+            If dc.ContainsKey(classificacaoExistente) = False Then
+                dc.Add(classificacaoExistente, classificacaoExistente)
             End If
         Next
 
