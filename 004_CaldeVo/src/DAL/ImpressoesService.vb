@@ -549,8 +549,8 @@ Public Class ImpressoesService
                 If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
 
 
-                Dim mCodAquisicao As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
-                Dim mCodAquisicaocod As I_CodAquisicao = If(ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mCodAquisicao.Fk_CodAquisicao), New I_CodAquisicao)
+                Dim mAquisicao As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
+                Dim mCodAquisicao As I_CodAquisicao = If(ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mAquisicao.Fk_CodAquisicao), New I_CodAquisicao)
 
                 Dim mAlteracao As List(Of I_InventarioAlteracao) = ColAlteracao.FindAll(Function(x) x.Fk_Inventario = _pk_Inventario)
                 Dim ultimoItem As I_CodAlteracao = Nothing
@@ -574,15 +574,15 @@ Public Class ImpressoesService
 
                 ' Example: acquisition 1000 plus increases of 200 gives 1200. With prior charges
                 ' of 400 and 200 this year, the total is 600 and the net 600.
-                Dim ValorPatrimonialActualizado As Double = mCodAquisicao.Valor + ValorDasAlteracoesAcrescimos
+                Dim ValorPatrimonialActualizado As Double = mAquisicao.Valor + ValorDasAlteracoesAcrescimos
 
                 Dim ValortotalDaAmortizacao As Double = ValorAmortizacao + AmortizacaoAcumulada
                 Dim ValorPatrimonialLiquidoTotal As Double = ValorPatrimonialActualizado - ValortotalDaAmortizacao
 
                 ' ultimoItem is read without a Nothing check; a positive sum above means
                 ' alteration rows exist.
-                dt.Rows.Add(mActividade, mClasse, mTipoBem, mbem, mInventario.NumInventario, mClassificacao.Designacao, mInventario.Data.Month & "-" & mInventario.Data.Year, mCodAquisicaocod.Codigo, _
-                            mCodAquisicao.Valor, ultimoItem.Codigo, ValorDasAlteracoesAcrescimos, ValorPatrimonialActualizado, mClassificacao.VidaUtil, AmortizacaoAcumulada, _
+                dt.Rows.Add(mActividade, mClasse, mTipoBem, mbem, mInventario.NumInventario, mClassificacao.Designacao, mInventario.Data.Month & "-" & mInventario.Data.Year, mCodAquisicao.Codigo, _
+                            mAquisicao.Valor, ultimoItem.Codigo, ValorDasAlteracoesAcrescimos, ValorPatrimonialActualizado, mClassificacao.VidaUtil, AmortizacaoAcumulada, _
                             mItemDoMapaMov.Taxa, ValorAmortizacao, ValortotalDaAmortizacao, ValorPatrimonialLiquidoTotal)
             End If
 
@@ -690,8 +690,8 @@ Public Class ImpressoesService
                 If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
 
 
-                Dim mCodAquisicao As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
-                Dim mCodAquisicaocod As I_CodAquisicao = If(ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mCodAquisicao.Fk_CodAquisicao), New I_CodAquisicao)
+                Dim mAquisicao As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
+                Dim mCodAquisicao As I_CodAquisicao = If(ColCodAquisicao.Find(Function(x) x.Pk_CodAquisicao = mAquisicao.Fk_CodAquisicao), New I_CodAquisicao)
 
                 Dim mAlteracao As List(Of I_InventarioAlteracao) = ColAlteracao.FindAll(Function(x) x.Fk_Inventario = _pk_Inventario)
                 Dim ultimoItem As I_CodAlteracao = Nothing
@@ -714,12 +714,12 @@ Public Class ImpressoesService
                 Dim ValorPatrimonialActualizado As Double = 0
                 ' Example: 1000 with decreases of -300 gives 700. Prior charges of 400 and 200
                 ' this year leave a net of 100.
-                ValorPatrimonialActualizado = mCodAquisicao.Valor + ValorDasAlteracoesDiminuicoes
+                ValorPatrimonialActualizado = mAquisicao.Valor + ValorDasAlteracoesDiminuicoes
                 Dim ValortotalDaAmortizacao As Double = ValorAmortizacao + AmortizacaoAcumulada
                 Dim ValorPatrimonialLiquidoTotal As Double = ValorPatrimonialActualizado - ValortotalDaAmortizacao
 
-                dt.Rows.Add(mActividade, mClasse, mTipoBem, mbem, mInventario.NumInventario, mClassificacao.Designacao, mInventario.Data.Month & "-" & mInventario.Data.Year, mCodAquisicaocod.Codigo, _
-                            mCodAquisicao.Valor, ultimoItem.Codigo, ValorDasAlteracoesDiminuicoes, ValorPatrimonialActualizado, mClassificacao.VidaUtil, AmortizacaoAcumulada, _
+                dt.Rows.Add(mActividade, mClasse, mTipoBem, mbem, mInventario.NumInventario, mClassificacao.Designacao, mInventario.Data.Month & "-" & mInventario.Data.Year, mCodAquisicao.Codigo, _
+                            mAquisicao.Valor, ultimoItem.Codigo, ValorDasAlteracoesDiminuicoes, ValorPatrimonialActualizado, mClassificacao.VidaUtil, AmortizacaoAcumulada, _
                             mItemDoMapaMov.Taxa, ValorAmortizacao, ValortotalDaAmortizacao, ValorPatrimonialLiquidoTotal)
 
 
