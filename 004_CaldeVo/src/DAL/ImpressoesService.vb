@@ -1107,8 +1107,8 @@ Public Class ImpressoesService
         tablecodes.Columns.Add("Value", GetType(String))
         tablecodes.AcceptChanges()
 
-        Dim Pendentes As DataTable = DB.Select("distinct year(Data) as anos").From(I_Inventario.Schema).ExecuteDataSet().Tables(0)
-        For Each mRow As DataRow In Pendentes.Rows
+        Dim dtAnos As DataTable = DB.Select("distinct year(Data) as anos").From(I_Inventario.Schema).ExecuteDataSet().Tables(0)
+        For Each mRow As DataRow In dtAnos.Rows
             'nts a coluna Pk tem q ser numerica, e para o JQGrid ficar ordenado pela coluna pk as rows tem que ser inseridas Ordenadas por Pk.
             tablecodes.Rows.Add(DataRows.Try(Of Integer)(mRow, "anos", 0), DataRows.Try(Of String)(mRow, "anos", ""))
 
