@@ -210,8 +210,8 @@ Public Class ImpressoesService
 
 
                 Dim mActividade As String = ""
-                Dim ColActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
-                If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
+                Dim oActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
+                If (oActividade IsNot Nothing) Then mActividade = oActividade.Actividade
 
 
                 Dim mClassificadInv As I_ClassificacaoInventario = ColClassificacao.Find(Function(x) x.Pk_ClassificacaoInventario = _fk_Classificacao)
@@ -304,8 +304,8 @@ Public Class ImpressoesService
 
 
                 Dim mActividade As String = ""
-                Dim ColActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
-                If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
+                Dim oActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
+                If (oActividade IsNot Nothing) Then mActividade = oActividade.Actividade
 
                 Dim mClassificadInv As I_ClassificacaoInventario = ColClassificacao.Find(Function(x) x.Pk_ClassificacaoInventario = _fk_Classificacao)
                 Dim mClasse As String = mClassificadInv.Classificacao.Substring(0, 3)
@@ -389,8 +389,8 @@ Public Class ImpressoesService
                 Dim _fk_Classificacao As Integer = mInventario.Fk_ClassificacaoInventario
 
                 Dim mActividade As String = ""
-                Dim ColActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
-                If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
+                Dim oActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
+                If (oActividade IsNot Nothing) Then mActividade = oActividade.Actividade
 
 
                 Dim mClassificadInv As I_ClassificacaoInventario = ColClassificacao.Find(Function(x) x.Pk_ClassificacaoInventario = _fk_Classificacao)
@@ -545,8 +545,8 @@ Public Class ImpressoesService
                 Dim mbem As String = mClassificacao.Classificacao.Substring(5)
                 Dim mActividade As String = ""
 
-                Dim ColActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
-                If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
+                Dim oActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
+                If (oActividade IsNot Nothing) Then mActividade = oActividade.Actividade
 
 
                 Dim mAquisicao As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
@@ -686,8 +686,8 @@ Public Class ImpressoesService
 
                 Dim mActividade As String = ""
 
-                Dim ColActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
-                If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
+                Dim oActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
+                If (oActividade IsNot Nothing) Then mActividade = oActividade.Actividade
 
 
                 Dim mAquisicao As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
@@ -816,8 +816,8 @@ Public Class ImpressoesService
 
                 Dim mActividade As String = ""
 
-                Dim ColActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
-                If (ColActividade IsNot Nothing) Then mActividade = ColActividade.Actividade
+                Dim oActividade As I_Actividade = ColActividades.Find(Function(x) x.Pk_Actividades = _fk_Actividade)
+                If (oActividade IsNot Nothing) Then mActividade = oActividade.Actividade
 
 
                 Dim mAquisicaoItemdoInventario As I_InventarioAquisicao = If(ColAquisicao.Find(Function(x) x.Fk_Inventario = _pk_Inventario), New I_InventarioAquisicao)
