@@ -21,10 +21,10 @@ Public Class AmortizacaoService
 
     Public Function CarregaDocumentosDoInventarioDoAno(Pk_Inventario As Integer, Ano As Integer) As I_DocumentoCollection
         ' All changes for the asset are loaded and the year is filtered in memory below.
-        Dim inventarios As I_InventarioAlteracaoCollection = (New I_InventarioAlteracaoCollection).Where(I_InventarioAlteracao.Columns.Fk_Inventario, Pk_Inventario).Load
+        Dim alteracoes As I_InventarioAlteracaoCollection = (New I_InventarioAlteracaoCollection).Where(I_InventarioAlteracao.Columns.Fk_Inventario, Pk_Inventario).Load
 
         Dim result As New List(Of Integer)
-        For Each alteracao As I_InventarioAlteracao In inventarios
+        For Each alteracao As I_InventarioAlteracao In alteracoes
             If alteracao.Data.Year = Ano Then
                 'Change
                 result.Add(alteracao.Pk_InventarioAlteracao)
@@ -40,9 +40,9 @@ Public Class AmortizacaoService
         ' The value stays 0 when no change has this exact date, and the query then looks for
         ' documents of change 0.
         Dim Pk_InventAlteracao As Integer = 0
-        Dim inventarios As I_InventarioAlteracaoCollection = (New I_InventarioAlteracaoCollection).Where(I_InventarioAlteracao.Columns.Fk_Inventario, Pk_Inventario).Load
+        Dim alteracoes As I_InventarioAlteracaoCollection = (New I_InventarioAlteracaoCollection).Where(I_InventarioAlteracao.Columns.Fk_Inventario, Pk_Inventario).Load
 
-        For Each alteracao As I_InventarioAlteracao In inventarios
+        For Each alteracao As I_InventarioAlteracao In alteracoes
             ' Exact DateTime equality, so the time part must match too. If several changes match,
             ' the last one wins.
             If alteracao.Data = Data Then
