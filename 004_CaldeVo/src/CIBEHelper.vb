@@ -281,11 +281,11 @@ Friend MustInherit Class CIBEHelper
     ''' No-op when the object is unknown. A failure while moving ownership to dbo is ignored.
     ''' </summary>
     Public Sub AlterarSchema(table As String)
-        Dim schemaDt = GetSchema(table)
-        If schemaDt = "" Then Return
+        Dim dono = GetSchema(table)
+        If dono = "" Then Return
 
         Try
-            SQL.X(schema_prm, "EXEC sp_changeobjectowner '" & schemaDt & "." & table & "', 'dbo'", SQL.EmptyParam)
+            SQL.X(schema_prm, "EXEC sp_changeobjectowner '" & dono & "." & table & "', 'dbo'", SQL.EmptyParam)
         Catch
         End Try
     End Sub
