@@ -159,17 +159,17 @@ Namespace SubSonic
 
         Public Function Where(columnName As String, value As Object) As ListType
             wheres.Add(New SubSonic.Where(columnName, Comparison.Equals, value))
-            Return DirectCast(CObj(Me), ListType)
+            Return DirectCast(Me, ListType)
         End Function
 
         Public Function OrderByAsc(columnName As String) As ListType
             orders.Add("[" & columnName & "] ASC")
-            Return DirectCast(CObj(Me), ListType)
+            Return DirectCast(Me, ListType)
         End Function
 
         Public Function OrderByDesc(columnName As String) As ListType
             orders.Add("[" & columnName & "] DESC")
-            Return DirectCast(CObj(Me), ListType)
+            Return DirectCast(Me, ListType)
         End Function
 
         ''' <summary>Adds the rows of the item table that pass the wheres, in the given order.</summary>
@@ -180,7 +180,7 @@ Namespace SubSonic
             Using rdr = q.ExecuteReader()
                 LoadRows(rdr)
             End Using
-            Return DirectCast(CObj(Me), ListType)
+            Return DirectCast(Me, ListType)
         End Function
 
         Public Sub BatchSave()

@@ -126,7 +126,7 @@ Namespace SubSonic
         Public Function ExecuteAsCollection(Of ListType As New)() As ListType
             Dim list As New ListType()
             Using rdr = ExecuteReader()
-                DirectCast(CObj(list), IActiveList).LoadRows(rdr)
+                DirectCast(list, IActiveList).LoadRows(rdr)
             End Using
             Return list
         End Function
@@ -235,7 +235,7 @@ Namespace SubSonic
         ''' <summary>Runs on the given provider, else on the provider of the list's item table.</summary>
         Public Function ExecuteAsCollection(Of ListType As New)(sql As String) As ListType
             Dim list As New ListType()
-            Dim target = DirectCast(CObj(list), IActiveList)
+            Dim target = DirectCast(list, IActiveList)
             Using rdr = If(provider, target.Table.Provider).ExecuteReader(sql, Nothing)
                 target.LoadRows(rdr)
             End Using
