@@ -4,7 +4,6 @@
 Imports System.Configuration
 Imports System.Data.SqlClient
 Imports MilaLia.Core.Shared
-Imports MySqlConnector
 
 Namespace MilaLia.Core
 

@@ -90,8 +90,7 @@ Namespace MilaLia.Core
             m = Regex.Match(s, "^\s*IF\s+(?<not>NOT\s+)?EXISTS\s*(?<q>\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\))\s*(?<rest>.*)$", Opt)
             If m.Success Then
                 Dim rest = Regex.Replace(m.Groups("rest").Value, "^\s*BEGIN\s+(.*)\bEND\s*;?\s*$", "$1", Opt).Trim().TrimEnd(";"c)
-                s = "BEGIN NOT ATOMIC IF " & m.Groups("not").Value & "EXISTS " & Rewrite(m.Groups("q").Value) & " THEN " & Rewrite(rest) & "; END IF; END"
-                Return s
+                Return "BEGIN NOT ATOMIC IF " & m.Groups("not").Value & "EXISTS " & Rewrite(m.Groups("q").Value) & " THEN " & Rewrite(rest) & "; END IF; END"
             End If
             ' 5
             m = Regex.Match(s, "^(?<head>\s*SELECT\s+(DISTINCT\s+)?)TOP\s*\(?\s*(?<n>\d+)\s*\)?\s+(?<rest>.*?)\s*;?\s*$", Opt)
@@ -104,8 +103,8 @@ Namespace MilaLia.Core
             ' 10
             s = Regex.Replace(s, "\bCONVERT\s*\(\s*DATETIME\s*,\s*(?<e>'[^']*'|[^,()]+?)\s*,\s*10[35]\s*\)", "STR_TO_DATE(REPLACE(REPLACE(${e}, '/', '-'), '.', '-'), '%d-%m-%Y %H:%i:%s')", Opt)
             ' 11
-            Const op = "(?<o>'(?:[^']|'')*'|@\w+|(?:\[\w+\]|[a-z_]\w*)(?:\.(?:\[\w+\]|[a-z_]\w*))*(?!\s*\())"
-            s = Regex.Replace(s, op & "(?:\s*\+\s*" & op & ")+|'(?:[^']|'')*'", Function(x) If(x.Groups("o").Captures.Count > 1, String.Join(" || ", x.Groups("o").Captures.Cast(Of Capture)), x.Value), Opt)
+            Const operand = "(?<o>'(?:[^']|'')*'|@\w+|(?:\[\w+\]|[a-z_]\w*)(?:\.(?:\[\w+\]|[a-z_]\w*))*(?!\s*\())"
+            s = Regex.Replace(s, operand & "(?:\s*\+\s*" & operand & ")+|'(?:[^']|'')*'", Function(x) If(x.Groups("o").Captures.Count > 1, String.Join(" || ", x.Groups("o").Captures.Cast(Of Capture)), x.Value), Opt)
             ' 12
             s = Regex.Replace(s, "\)\s+(?=(INSERT|UPDATE|DELETE|ALTER|CREATE)\s)", "); ", Opt)
             ' 13

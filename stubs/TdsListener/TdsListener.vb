@@ -147,8 +147,8 @@ Public Class TdsListener
             End Using
         Catch ex As Exception
             w.BaseStream.SetLength(whole)
-            Dim my = TryCast(ex, MySqlException)
-            ErrorToken(w, If(my Is Nothing, 50000, my.Number), 16, ex.Message) : Done(w, 2, 0, 0)
+            Dim mySqlEx = TryCast(ex, MySqlException)
+            ErrorToken(w, If(mySqlEx Is Nothing, 50000, mySqlEx.Number), 16, ex.Message) : Done(w, 2, 0, 0)
         End Try
     End Sub
 
