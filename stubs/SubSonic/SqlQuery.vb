@@ -93,8 +93,6 @@ Namespace SubSonic
                         Continue For
                     Case Comparison.Equals : conds.Add(Column(w.ColumnName) & " = " & name)
                     Case Comparison.NotEquals : conds.Add(Column(w.ColumnName) & " <> " & name)
-                    Case Comparison.GreaterThan : conds.Add(Column(w.ColumnName) & " > " & name)
-                    Case Comparison.GreaterOrEquals : conds.Add(Column(w.ColumnName) & " >= " & name)
                     Case Comparison.LessOrEquals : conds.Add(Column(w.ColumnName) & " <= " & name)
                     Case Comparison.NotLike : conds.Add(Column(w.ColumnName) & " NOT LIKE " & name)
                 End Select

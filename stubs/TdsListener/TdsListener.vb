@@ -16,7 +16,6 @@ Public Class TdsListener
 
     Private Shared running As TdsListener
     Private ReadOnly listener As TcpListener
-    Private ReadOnly clients As New List(Of TcpClient)
 
     ''' <summary>Starts the listener, or returns the one this process already runs.</summary>
     Public Shared Function Start(Optional port As Integer = 1433) As TdsListener
@@ -34,25 +33,14 @@ Public Class TdsListener
         t.Start()
     End Sub
 
-    Public Sub [Stop]()
-        SyncLock GetType(TdsListener)
-            If running Is Me Then running = Nothing
-        End SyncLock
-        listener.Stop()
-        SyncLock clients
-            For Each c In clients.ToList() : c.Close() : Next
-        End SyncLock
-    End Sub
-
     Private Sub AcceptLoop()
         Try
             Do
                 Dim c = listener.AcceptTcpClient()
-                SyncLock clients : clients.Add(c) : End SyncLock
                 Dim t As New Thread(Sub() Serve(c)) With {.IsBackground = True}
                 t.Start()
             Loop
-        Catch ' the listener was stopped
+        Catch ' the listener failed
         End Try
     End Sub
 
@@ -89,11 +77,10 @@ Public Class TdsListener
                 End Select
                 Send(s, CType(w.BaseStream, MemoryStream).ToArray())
             Loop
-        Catch ' the client went away or the listener was stopped
+        Catch ' the client went away
         Finally
             If cn IsNot Nothing Then cn.Dispose()
             client.Close()
-            SyncLock clients : clients.Remove(client) : End SyncLock
         End Try
     End Sub
 
