@@ -451,14 +451,14 @@ Namespace DAL
 			For i As Integer = Me.Count - 1 To 0 Step -1
 				Dim item As I_Imagem = Me(i)
 				For Each condition As [Where] In Me.wheres
-					Dim isMatched As Boolean = False
+					Dim shouldRemove As Boolean = False
 					' ColumnName must name a public property of the item type, and the lookup is
 					' case-sensitive.
-					Dim property1 = item.[GetType]().GetProperty(condition.ColumnName)
-					If property1.CanRead Then
-						Dim itemValue = property1.GetValue(item, Nothing)
+					Dim prop = item.[GetType]().GetProperty(condition.ColumnName)
+					If prop.CanRead Then
+						Dim itemValue = prop.GetValue(item, Nothing)
 
-						' Only Equals is handled; any other comparison leaves isMatched False, so
+						' Only Equals is handled; any other comparison leaves shouldRemove False, so
 						' that condition never removes anything.
 						Select Case condition.Comparison
 							Case Comparison.Equals
@@ -467,16 +467,16 @@ Namespace DAL
 								' an Integer 5 keeps the item, but a Long 5 compares unequal and
 								' the item is removed.
 								If Not (Object.Equals(itemValue, condition.ParameterValue)) Then
-									' isMatched is set when the value differs, so True here means
+									' shouldRemove is set when the value differs, so True here means
 									' the item fails the condition and is dropped.
-									isMatched = True
+									shouldRemove = True
 								End If
 								Exit Select
 						End Select
 					End If
 					' One failed condition is enough to remove the item, so conditions combine as
 					' AND. Exit For stops it being removed twice.
-					If isMatched Then
+					If shouldRemove Then
 						Me.Remove(item)
 						Exit For
 					End If
@@ -885,10 +885,10 @@ Namespace DAL
 			For i As Integer = Me.Count - 1 To 0 Step -1
 				Dim item As I_IntervencoesInventario = Me(i)
 				For Each condition As [Where] In Me.wheres
-					Dim isMatched As Boolean = False
-					Dim property1 = item.[GetType]().GetProperty(condition.ColumnName)
-					If property1.CanRead Then
-						Dim itemValue = property1.GetValue(item, Nothing)
+					Dim shouldRemove As Boolean = False
+					Dim prop = item.[GetType]().GetProperty(condition.ColumnName)
+					If prop.CanRead Then
+						Dim itemValue = prop.GetValue(item, Nothing)
 
 						Select Case condition.Comparison
 							Case Comparison.Equals
@@ -896,14 +896,14 @@ Namespace DAL
 								' value to have the property's exact type, so an Integer 5 and a
 								' Long 5 do not match.
 								If Not (Object.Equals(itemValue, condition.ParameterValue)) Then
-									isMatched = True
+									shouldRemove = True
 								End If
 								Exit Select
 						End Select
 					End If
 					' Any failed condition removes the item, so conditions combine as AND. Exit
 					' For keeps it from being removed twice.
-					If isMatched Then
+					If shouldRemove Then
 						Me.Remove(item)
 						Exit For
 					End If

@@ -27,7 +27,7 @@ Namespace DAL
             For i As Integer = Me.Count - 1 To 0 Step -1
                 Dim item As I_ClassificacaoInventario = Me(i)
                 For Each w As Where In wheres
-                    Dim compare As Boolean = False
+                    Dim shouldRemove As Boolean = False
                     ' ColumnName is looked up as a property name on the record, so it must exactly
                     ' match a public property such as those named in the Columns structure.
                     Dim pi As Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
@@ -39,11 +39,11 @@ Namespace DAL
                                 ' boxed Integer 3 does not equal a boxed Long 3, so ParameterValue
                                 ' must have the property's own type or the item is removed.
                                 If Not Object.Equals(colvalue, w.ParameterValue) Then
-                                    compare = True
+                                    shouldRemove = True
                                 End If
                         End Select
                     End If
-                    If compare Then
+                    If shouldRemove Then
                         ' Exit For stops after the first failing condition, so an item is removed
                         ' at most once.
                         Me.Remove(item)

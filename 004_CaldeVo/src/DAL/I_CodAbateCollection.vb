@@ -23,18 +23,18 @@ Namespace DAL
             For i As Integer = Me.Count - 1 To 0 Step -1
                 Dim item As I_CodAbate = Me(i)
                 For Each w As Where In wheres
-                    Dim compare As Boolean = False
+                    Dim shouldRemove As Boolean = False
                     Dim pi As Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
                     If pi.CanRead Then
                         Dim colvalue As Object = pi.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case SubSonic.Comparison.Equals
                                 If Not Object.Equals(colvalue, w.ParameterValue) Then
-                                    compare = True
+                                    shouldRemove = True
                                 End If
                         End Select
                     End If
-                    If compare Then
+                    If shouldRemove Then
                         Me.Remove(item)
                         Exit For
                     End If

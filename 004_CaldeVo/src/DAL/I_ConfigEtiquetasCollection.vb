@@ -27,7 +27,7 @@ Namespace DAL
                 Dim item As I_ConfigEtiquetas = Me(i)
                 For j=0 to wheres.Count -1
                     Dim where As Where = wheres(j)
-                    Dim isMatch As Boolean = False
+                    Dim shouldRemove As Boolean = False
                     Dim piInfo As System.Reflection.PropertyInfo = item.GetType().GetProperty(where.ColumnName)
                     If piInfo.CanRead Then
                         Dim val As Object = piInfo.GetValue(item, Nothing)
@@ -36,12 +36,12 @@ Namespace DAL
                         Select Case where.Comparison
                             Case Comparison.Equals
                                 If Not Object.Equals(val, where.ParameterValue) Then
-                                    isMatch = True
+                                    shouldRemove = True
                                 End If
                             Case Else
                         End Select
                     End If
-                    If isMatch Then
+                    If shouldRemove Then
                         Me.Remove(item)
                         ' Once an item fails one condition it is gone, so its remaining conditions
                         ' are skipped.

@@ -24,7 +24,7 @@ Public Class I_ControloAcessosCollection
         For i As Integer = Me.Count - 1 To 0 Step -1
             Dim item As I_ControloAcessos = Me(i)
             For Each w As Where In Me.wheres
-                Dim isMatch As Boolean = False
+                Dim shouldRemove As Boolean = False
                 ' ColumnName must be the name of a public property of the item, because
                 ' GetProperty gives Nothing for an unknown name.
                 Dim pi As PropertyInfo = item.GetType().GetProperty(w.ColumnName)
@@ -37,11 +37,11 @@ Public Class I_ControloAcessosCollection
                             ' Integer 5 against a Long parameter 5 counts as unequal, and the item
                             ' is removed.
                             If Not Object.Equals(propVal, w.ParameterValue) Then
-                                isMatch = True
+                                shouldRemove = True
                             End If
                     End Select
                 End If
-                If isMatch Then
+                If shouldRemove Then
                     ' Exit For stops checking further conditions on an item that has already been
                     ' removed, so it is never removed twice.
                     Me.Remove(item)

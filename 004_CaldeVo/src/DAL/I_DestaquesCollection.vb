@@ -21,7 +21,7 @@ Public Class I_DestaquesCollection
         For i As Integer = Me.Count - 1 To 0 Step -1
             Dim item As I_Destaques = Me(i)
             For Each w As Where In Me.wheres
-                Dim isMatch As Boolean = False
+                Dim shouldRemove As Boolean = False
                 ' ColumnName must name a public property of the item. A value of Nothing equals
                 ' only a parameter value of Nothing.
                 Dim pi As PropertyInfo = item.GetType().GetProperty(w.ColumnName)
@@ -30,11 +30,11 @@ Public Class I_DestaquesCollection
                     Select Case w.Comparison
                         Case Comparison.Equals
                             If Not Object.Equals(propVal, w.ParameterValue) Then
-                                isMatch = True
+                                shouldRemove = True
                             End If
                     End Select
                 End If
-                If isMatch Then
+                If shouldRemove Then
                     Me.Remove(item)
                     Exit For
                 End If

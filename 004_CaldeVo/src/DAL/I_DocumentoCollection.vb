@@ -28,21 +28,21 @@ Public Class I_DocumentoCollection
     Public Function Filter() As I_DocumentoCollection 'Eliminar da lista
         'iterate the collection
         For i As Integer = Me.Count - 1 To 0 Step -1
-            Dim constraint As I_Documento = Me.Item(i)
+            Dim item As I_Documento = Me.Item(i)
 
             For Each w As Where In wheres
                 Dim forRemoval As Boolean = False
-                Dim myPropInfo As PropertyInfo = constraint.[GetType]().GetProperty(w.ColumnName)
+                Dim myPropInfo As PropertyInfo = item.[GetType]().GetProperty(w.ColumnName)
 
                 If myPropInfo.CanRead Then
-                    Dim constraintValue As Object = myPropInfo.GetValue(constraint, Nothing)
+                    Dim val As Object = myPropInfo.GetValue(item, Nothing)
 
                     Select Case w.Comparison
                     '***Comparação
 
                         Case Comparison.Equals
                             ' Object.Equals needs matching types, so Integer 5 and Long 5 differ.
-                            If Not Object.Equals(constraintValue, w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 forRemoval = True
                             End If
                             Exit Select
@@ -51,7 +51,7 @@ Public Class I_DocumentoCollection
                 End If
 
                 If forRemoval Then
-                    Me.Remove(constraint)
+                    Me.Remove(item)
 
                     Exit For
                 End If

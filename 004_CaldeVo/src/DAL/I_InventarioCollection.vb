@@ -26,22 +26,22 @@ Namespace DAL
                 Dim item As I_Inventario = Me(i)
                 For Each w As Where In wheres
                     'if an item does NOT match any of the wheres, remove it
-                    Dim isMatch As Boolean = False
+                    Dim shouldRemove As Boolean = False
                     ' The where's ColumnName must match a property name on I_Inventario.
-                    Dim val As PropertyInfo = item.[GetType]().GetProperty(w.ColumnName)
-                    If val.CanRead Then
-                        Dim columnValue As Object = val.GetValue(item, Nothing)
+                    Dim prop As PropertyInfo = item.[GetType]().GetProperty(w.ColumnName)
+                    If prop.CanRead Then
+                        Dim columnValue As Object = prop.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case Comparison.Equals
                                 If Not Object.Equals(columnValue, w.ParameterValue) Then
-                                    isMatch = True
+                                    shouldRemove = True
                                 End If
                             Case Else
                                 Exit Select
                         End Select
                     End If
 
-                    If isMatch Then
+                    If shouldRemove Then
                         Remove(item)
                         Exit For
                     End If

@@ -31,7 +31,7 @@ Public Class I_LocalCollection
                 'most of this just inside here down to the property reads should 
                 'probably be pushed out to the data class. It is just here for instructional
                 'purposes though.
-                Dim isMatch As Boolean = False
+                Dim shouldRemove As Boolean = False
                 ' The where clause's column name must match a property name of I_Local.
                 Dim prop As System.Reflection.PropertyInfo = rec.[GetType]().GetProperty(w.ColumnName)
                 If prop.CanRead Then
@@ -41,16 +41,16 @@ Public Class I_LocalCollection
                     Select Case w.Comparison
                         ' Comparisons other than Equals never remove a record.
                         Case Comparison.Equals
-                            ' Here isMatch marks a record to drop: it is set when the value
+                            ' Here shouldRemove marks a record to drop: it is set when the value
                             ' differs, so only equal records are kept.
                             If Not Object.Equals(propVal, w.ParameterValue) Then
-                                isMatch = True
+                                shouldRemove = True
                             End If
 
                     End Select
                 End If
 
-                If isMatch Then
+                If shouldRemove Then
                     Remove(rec)
                     ' One failing clause is enough, so the remaining clauses are skipped.
                     Exit For

@@ -20,19 +20,19 @@ Namespace DAL
 				' An item is removed as soon as one Equals condition fails, so kept items satisfy
 				' all of them; other comparisons never remove anything.
 				For Each w as Where In wheres
-					Dim isMatch as Boolean = False
+					Dim shouldRemove as Boolean = False
 					Dim pi as Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
 					If pi.CanRead Then
 						Dim propValue as Object = pi.GetValue(item, Nothing)
 						Select Case w.Comparison
 							Case Comparison.Equals 
 							    If (Not Object.Equals(propValue, w.ParameterValue))	
-								    isMatch = True
+								    shouldRemove = True
 								End If
 						End Select
 					End If
 
-					If isMatch Then
+					If shouldRemove Then
 						Me.Remove(item)
 						Exit For
 					End If

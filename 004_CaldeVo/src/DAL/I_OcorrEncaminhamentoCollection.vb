@@ -23,19 +23,19 @@ Namespace DAL
             for i as Integer = Me.Count - 1 to 0 Step -1		
 				Dim item As I_OcorrEncaminhamento = Me(i)
                 For Each whereClause As Where In wheres
-            	    Dim isMatch As Boolean = False
-           		    Dim type As Reflection.PropertyInfo = item.GetType().GetProperty(whereClause.ColumnName)
-                    if type.CanRead
-                        Dim thisValue As Object = type.GetValue(item, nothing)
+            	    Dim shouldRemove As Boolean = False
+           		    Dim prop As Reflection.PropertyInfo = item.GetType().GetProperty(whereClause.ColumnName)
+                    if prop.CanRead
+                        Dim thisValue As Object = prop.GetValue(item, nothing)
                         Select Case whereClause.Comparison
                         Case SubSonic.Comparison.Equals
                             ' An item is removed when any Equals clause fails. Comparisons other
                             ' than Equals never remove an item, and the collection is changed in
                             ' place.
-                            If not Object.Equals(thisValue, whereClause.ParameterValue) Then isMatch = True
+                            If not Object.Equals(thisValue, whereClause.ParameterValue) Then shouldRemove = True
                         End Select
                     End If
-                    If isMatch Then
+                    If shouldRemove Then
                         Me.Remove(item)
                         Exit For
                     End If

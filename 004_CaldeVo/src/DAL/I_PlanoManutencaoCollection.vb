@@ -27,24 +27,24 @@ namespace DAL
             For i As Integer = Me.Count - 1 To 0 Step -1
                 Dim item As I_PlanoManutencao = Me(i)
                 For Each wh As Where In wheres
-                    Dim bln As Boolean = False
+                    Dim shouldRemove As Boolean = False
                     ' Each ColumnName must name a readable public property of I_PlanoManutencao.
                     Dim prop As PropertyInfo = item.GetType().GetProperty(wh.ColumnName)
                     If prop.CanRead Then
-                        Dim compare As Object = prop.GetValue(item, Nothing)
+                        Dim val As Object = prop.GetValue(item, Nothing)
 
                         ' Only Equals conditions can drop an item. All other comparisons keep it.
                         Select Case wh.Comparison
                             Case Comparison.Equals
                                 ' Object.Equals compares boxed types too, so an Integer 5 does not
                                 ' match a Long 5.
-                                If Not Object.Equals(compare, wh.ParameterValue) Then
-                                    bln = True
+                                If Not Object.Equals(val, wh.ParameterValue) Then
+                                    shouldRemove = True
                                 End If
                                 Exit Select
                         End Select
                     End If
-                    If bln Then
+                    If shouldRemove Then
                         Me.Remove(item)
                         ' One failed condition is enough to drop the item, so the remaining
                         ' conditions are not checked.

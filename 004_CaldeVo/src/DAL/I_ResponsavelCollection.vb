@@ -23,17 +23,17 @@ Namespace DAL
 			For i As Integer = Me.Count - 1 To 0 Step -1
 				Dim item As I_Responsavel = Me(i)
 
-				For Each designField As SubSonic.Where In Me.wheres
-					Dim behavior As Boolean = False
-					Dim objectPropertyInfo As System.Reflection.PropertyInfo = item.GetType().GetProperty(designField.ColumnName)
+				For Each w As SubSonic.Where In Me.wheres
+					Dim shouldRemove As Boolean = False
+					Dim objectPropertyInfo As System.Reflection.PropertyInfo = item.GetType().GetProperty(w.ColumnName)
 					If objectPropertyInfo.CanRead Then
 						Dim objectValue As Object = objectPropertyInfo.GetValue(item, Nothing)
 
-						Select Case designField.Comparison
+						Select Case w.Comparison
 							Case SubSonic.Comparison.Equals
 								' Object.Equals also compares types, so a boxed Integer 5 and a
 								' boxed Long 5 count as different.
-								behavior = Not Object.Equals(objectValue, designField.ParameterValue)
+								shouldRemove = Not Object.Equals(objectValue, w.ParameterValue)
 								Exit Select
 							Case SubSonic.Comparison.GreaterOrEquals
 								Exit Select
@@ -44,7 +44,7 @@ Namespace DAL
 						End Select
 					End If
 
-					If behavior Then
+					If shouldRemove Then
 						Me.Remove(item)
 						Exit For
 					End If

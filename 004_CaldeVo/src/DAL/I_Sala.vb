@@ -26,25 +26,25 @@ Public Class I_SalaCollection
             Dim item As I_Sala = Me(i)
             ' Each stored condition is tested against the item. The first failing one removes it,
             ' and Exit For skips the remaining conditions.
-            For Each test As SubSonic.Where In Me.wheres
+            For Each w As SubSonic.Where In Me.wheres
                 Dim remove As Boolean = False
 
-                ' test.ColumnName must name a public property of I_Sala, such as "FK_Piso",
+                ' w.ColumnName must name a public property of I_Sala, such as "FK_Piso",
                 ' because matching is by property name.
-                Dim val As System.Reflection.PropertyInfo = item.[GetType]().GetProperty(test.ColumnName)
-                If val.CanRead Then
+                Dim prop As System.Reflection.PropertyInfo = item.[GetType]().GetProperty(w.ColumnName)
+                If prop.CanRead Then
                     ' The value comes from the typed getter. A null date reads as 1900-01-01 and a
                     ' null FK_Piso as 0, so a filter on FK_Piso = 0 also keeps rows whose FK_Piso
                     ' is null.
-                    Dim testVal As Object = val.GetValue(item, Nothing)
+                    Dim val As Object = prop.GetValue(item, Nothing)
                     ' Only Equals conditions are applied. Any other comparison keeps every item,
                     ' so such conditions filter nothing.
-                    Select Case test.Comparison
+                    Select Case w.Comparison
                         Case Comparison.Equals
                             ' Equals on a boxed value is type-sensitive. An Integer property
                             ' holding 3, compared with a Long parameter of 3, is not equal, so the
                             ' item is removed.
-                            If Not Object.Equals(testVal, test.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                         Case Else
