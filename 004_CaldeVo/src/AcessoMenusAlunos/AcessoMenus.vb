@@ -314,11 +314,11 @@ Public Class AcessoMenus
         Dim BD As New UtilService
         ' The ids go into the SQL as an inline IN list, one query per sublist from GetSplittedList
         ' with size 1000. This keeps each statement's list short.
-        Dim lstLstAlunoCursos As List(Of List(Of Integer)) = BD.GetSplittedList(LstIdUtilizador, 1000)
+        Dim lstlstids As List(Of List(Of Integer)) = BD.GetSplittedList(LstIdUtilizador, 1000)
 
         Dim ConStr As String = ConfigurationManager.AppSettings("ConexaoUtilizadores")
 
-        For Each lst As List(Of Integer) In lstLstAlunoCursos
+        For Each lst As List(Of Integer) In lstlstids
             Dim sql As String = "SELECT DISTINCT PerfilDaAplicacao.Nome,UtilizadorNoPerfil.*" &
                       " From Aplicacao INNER JOIN PerfilDaAplicacao ON Aplicacao.PK_Aplicacao = PerfilDaAplicacao.FK_Aplicacao " &
                       " INNER JOIN UtilizadorNoPerfil ON UtilizadorNoPerfil.FK_PerfilDaAplicacao=PerfilDaAplicacao.PK_PerfilDaAplicacao " &
