@@ -24,7 +24,7 @@ Public Class ModelPersistence
     ''' </summary>
     Private Const insertQuery As String = "insert into {0} values('{1}', '{2}', getdate(), getdate())"
     Private Const existsQuery As String = "select 1 from {0} where {1} = '{2}'"
-    Private Const tooOldQuery As String = "select 1 from {0} where {1} = '{2}' and ModifiedOn > '{3}'"
+    Private Const fresherThanQuery As String = "select 1 from {0} where {1} = '{2}' and ModifiedOn > '{3}'"
     Private Const loadQuery As String = "select Model from {0} where {1} = '{2}'"
 
     ''' <summary>
@@ -91,7 +91,7 @@ Public Class ModelPersistence
     End Function
 
     Private Shared Function IsFresherThan(ByVal key As String, ByVal validity As Date) As Boolean
-        Dim t As System.Data.DataTable = SQL.Q(BdItem.Serwit, tooOldQuery.FormatWith(DataStoreName, PkField, key.EscapeToSql, validity.To_yyyymmdd_ZeroPadded), SQL.EmptyParam)
+        Dim t As System.Data.DataTable = SQL.Q(BdItem.Serwit, fresherThanQuery.FormatWith(DataStoreName, PkField, key.EscapeToSql, validity.To_yyyymmdd_ZeroPadded), SQL.EmptyParam)
         Return t.FirstCell(Of Integer)(0) > 0
     End Function
 
