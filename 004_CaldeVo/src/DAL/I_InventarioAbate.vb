@@ -306,7 +306,7 @@ Namespace DAL
             Get
                 ' A null Fk_Inventario reads as 0, so use Fk_InventarioHasValue to tell null apart
                 ' from a stored 0.
-                Return If(GetColumnValue(Of [Nullable](Of Integer))( Columns.Fk_Inventario ),CInt(0))
+                Return If(GetColumnValue(Of [Nullable](Of Integer))( Columns.Fk_Inventario ),0)
             End Get
             Set
                 SetColumnValue(Columns.Fk_Inventario, Value)
@@ -330,7 +330,7 @@ Namespace DAL
         <XmlAttribute("Fk_CodAbate")> _
         Public Property Fk_CodAbate() As Integer
             Get
-                Return If(GetColumnValue(Of [Nullable](Of Integer))( Columns.Fk_CodAbate ),CInt(0))
+                Return If(GetColumnValue(Of [Nullable](Of Integer))( Columns.Fk_CodAbate ),0)
             End Get
             Set
                 SetColumnValue(Columns.Fk_CodAbate, Value)
@@ -477,7 +477,7 @@ Namespace DAL
         <XmlAttribute("Fk_MotivoAbate")> _
         Public Property Fk_MotivoAbate() As Integer
             Get
-                Return If(GetColumnValue(Of [Nullable](Of Integer))( Columns.Fk_MotivoAbate ),CInt(0))
+                Return If(GetColumnValue(Of [Nullable](Of Integer))( Columns.Fk_MotivoAbate ),0)
             End Get
             Set
                 SetColumnValue(Columns.Fk_MotivoAbate, Value)

@@ -308,7 +308,7 @@ namespace DAL
 				If Not value Then
 					SetColumnValue(Columns.Fk_Inventario, Nothing)
 				ElseIf value And Not prop.HasValue Then
-					SetColumnValue(Columns.Fk_Inventario, CType(0, Integer))
+					SetColumnValue(Columns.Fk_Inventario, 0)
 				End If
 			End Set
 		End Property
@@ -338,7 +338,7 @@ namespace DAL
 				If Not value Then
 					SetColumnValue(Columns.Fk_CodAquisicao, Nothing)
 				ElseIf value And Not prop.HasValue Then
-					SetColumnValue(Columns.Fk_CodAquisicao, CType(0, Integer))
+					SetColumnValue(Columns.Fk_CodAquisicao, 0)
 				End If
 			End Set
 		End Property
@@ -368,7 +368,7 @@ namespace DAL
 				If Not value Then
 					SetColumnValue(Columns.Fk_TipoDespesaAquisicao, Nothing)
 				ElseIf value And Not prop.HasValue Then
-					SetColumnValue(Columns.Fk_TipoDespesaAquisicao, CType(0, Integer))
+					SetColumnValue(Columns.Fk_TipoDespesaAquisicao, 0)
 				End If
 			End Set
 		End Property
@@ -458,7 +458,7 @@ namespace DAL
 				If Not value Then
 					SetColumnValue(Columns.NumeroRendas, Nothing)
 				ElseIf value And Not prop.HasValue Then
-					SetColumnValue(Columns.NumeroRendas, CType(0, Integer))
+					SetColumnValue(Columns.NumeroRendas, 0)
 				End If
 			End Set
 		End Property
