@@ -23,8 +23,6 @@ Namespace DAL
         ''' another database query. Items are removed from this same collection.
         ''' </summary>
         Public Function Filter() As I_AmortizacaoInventarioCollection
-            Dim wheres As List(Of Where)
-
             ' Walk from the last item to the first so that removing the current item never shifts
             ' an item that has not been visited yet.
             For i As Integer = Me.Count - 1 To 0 Step -1
@@ -33,9 +31,7 @@ Namespace DAL
 
                 ' The conditions are read from the collection itself, so they must be set before
                 ' Filter is called.
-                wheres = Me.wheres
-
-                For Each where As Where In wheres
+                For Each where As Where In Me.wheres
 
                     Dim remove As Boolean = False
                     ' The where's ColumnName is used as a property name, so it only matches

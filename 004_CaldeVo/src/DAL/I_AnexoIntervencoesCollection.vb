@@ -20,17 +20,13 @@ Namespace DAL
         End Sub
 
         Public Function Filter() As I_AnexoIntervencoesCollection
-            Dim wheres As List(Of Where)
-
             ' Iterates backwards so removals do not skip items. Items are removed from this same
             ' collection, which is also returned.
             For i As Integer = Me.Count - 1 To 0 Step -1
                 Dim item As I_AnexoIntervencoes = Me(i)
 
 
-                wheres = Me.wheres
-
-                For Each where As Where In wheres
+                For Each where As Where In Me.wheres
 
                     Dim remove As Boolean = False
                     Dim p As PropertyInfo = item.GetType().GetProperty(where.ColumnName)
