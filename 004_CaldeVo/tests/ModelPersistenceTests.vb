@@ -9,7 +9,7 @@ Public Class ModelPersistenceTests
     <Fact>
     Public Sub SerializeModel_CreatesStoreStoresReadsBackOverwritesAndAgesOut()
         SQL.X(BdItem.Serwit, "DROP TABLE IF EXISTS _NewModelPersistence", SQL.EmptyParam)
-        Dim key = "w6-" & Guid.NewGuid().ToString()
+        Dim key = "modelo-" & Guid.NewGuid().ToString()
         Assert.Null(ModelPersistence.DeSerializeModel(Of Modelo)(key))
 
         ModelPersistence.SerializeModel(New Modelo With {.Nome = "O'Neil ""C:\x""", .Valores = New List(Of Integer) From {1, 2}}, key)
