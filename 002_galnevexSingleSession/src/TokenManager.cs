@@ -1,11 +1,13 @@
 using System;
+using System.Configuration;
 using Jose;
 
 namespace galnevex.SingleSession
 {
     public class TokenManager
     {
-        private const string KEY = "JWT_PASSWORD_PLACEHOLDER";
+        // The key the applications share, from the program's appSettings.
+        private static readonly string KEY = ConfigurationManager.AppSettings["SingleSessionKey"];
 
         public static string CreateToken(int idUser, string source)
         {
