@@ -229,7 +229,7 @@ Public Class AcessoMenus
 
             Dim ConStr As String = ConfigurationManager.AppSettings("ConexaoUtilizadores")
             Dim SQL As String = "delete from UtilizadorNoPerfil WHERE FK_PerfilDaAplicacao = @idPerfil "
-            MilaLia.Core.SQL.X(MilaLia.Core.[Shared].BdItem.Cibe, SQL, MilaLia.Core.SQL.Parameter("idPerfil", idPerfil))
+            MilaLia.Core.SQL.X(ConStr, SQL, MilaLia.Core.SQL.Parameter("idPerfil", idPerfil))
             SQL = "delete from PerfilDaAplicacao where PK_PerfilDaAplicacao=@idPerfil "
             MilaLia.Core.SQL.X(ConStr, SQL, MilaLia.Core.SQL.Parameter("idPerfil", idPerfil))
 
