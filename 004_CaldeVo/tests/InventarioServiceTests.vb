@@ -191,6 +191,8 @@ Public Class InventarioServiceTests
 
         svc.GravaInventarioAlteracao(alt.Pk_InventarioAlteracao, pk, cod.Pk_CodAlteracao, New Date(2022, 5, 6), -40, 4, 25, "teste")
         Assert.Equal(-40.0, svc.CarregaInventarioAlteracao(pk).Single().ValorAlteracao)
+        svc.GravaAlteracaoDoInventario(alt.Pk_InventarioAlteracao, pk, cod.Pk_CodAlteracao, New Date(2022, 5, 6), -50, 4, 25)
+        Assert.Equal(-50.0, svc.CarregaInventarioAlteracao(pk).Single().ValorAlteracao)
     End Sub
 
     ''' <summary>The year's only row in I_Ano, locked or open; Nothing leaves the year without a row.</summary>

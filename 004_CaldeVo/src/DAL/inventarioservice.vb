@@ -701,7 +701,7 @@ Namespace DAL
         ''' <remarks></remarks>
         Public Sub GravaAlteracaoDoInventario(ByVal Pk_InventarioAlteracao As Integer, ByVal Fk_Inventario As Integer, ByVal Fk_CodAlteracao As Integer, ByVal data As Date, ByVal ValorAlteracao As Double, ByVal VidaUtil As Integer, ByVal TaxaDeAmortisacao As Integer)
 
-            Dim alt As New I_InventarioAlteracao With {.Pk_InventarioAlteracao = Pk_InventarioAlteracao,
+            Dim alt As New I_InventarioAlteracao(Pk_InventarioAlteracao) With {.Pk_InventarioAlteracao = Pk_InventarioAlteracao,
                                                             .Fk_Inventario = Fk_Inventario,
                                                             .Fk_CodAlteracao = Fk_CodAlteracao,
                                                             .Data = data,
