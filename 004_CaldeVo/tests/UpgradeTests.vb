@@ -55,6 +55,11 @@ Public Class UpgradeTests
         Assert.True(New BDsUpdater(21, {BdItem.Inventario}).Run())
         Assert.True(New BDsUpdater(34, {BdItem.Inventario}).Run())
         Assert.Equal(12L, Q("SELECT COUNT(*) FROM D_Versao WHERE FK_Escola = 34 AND Versao < '2011'"))
+        ' one service for an updated school and then a new one
+        Dim svc As New ActualizacoesService()
+        svc.FazActualizacoes(21, svc.Datas(0))
+        svc.FazActualizacoes(55, svc.Datas(0))
+        Assert.Equal("2010.001", Q("SELECT GROUP_CONCAT(Versao) FROM D_Versao WHERE FK_Escola = 55"))
     End Sub
 
     <Fact>

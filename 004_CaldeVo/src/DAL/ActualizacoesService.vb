@@ -75,7 +75,8 @@ Public Class ActualizacoesService
         ListaErrosActualizacaoWeb = New List(Of String)
 
         ' GravaVersao and DaVersaoBD both read this school id, so it must be set before either
-        ' runs.
+        ' runs. Another school's version is not kept.
+        If IDEscola <> Me.fkEscola Then _VersaoBaseDados = 0
         Me.fkEscola = IDEscola
         ' DaVersaoBD queries D_Versao, so the table must exist first. On a new database this call
         ' creates it.
