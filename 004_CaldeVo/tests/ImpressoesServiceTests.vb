@@ -9,10 +9,13 @@ Imports CaldeVo.DAL
 '''    Schedule 79.92/319.68, 79.92/239.76, then the write-off entry.
 ''' C: bought July Y-3, gross 300 at 20%, no acquisition or write-off row; GR +100 (Aug) and DE -50
 '''    (Sept) that year. Schedule 70/280, 70/210, 70/140.
+''' D: bought Jan Y-4 for 1000, 20%; a GR of +400 at 25% in Y-3, its second year. Schedule 200/800,
+'''    then rebased on the net left 800+400: 300/900, 300/600, 300/300.
+''' E: bought March Y-3 for 500, 20%; a GR of +100 at 100% that year. Schedule 600/0.
 ''' </summary>
 Public Class MapasFixture
     Public ReadOnly Y As Integer = Now.Year
-    Public A, B, C As I_Inventario
+    Public A, B, C, D, E As I_Inventario
     Public ReadOnly Cod As New Dictionary(Of Integer, String)
     Public CodAq As New I_CodAquisicao With {.Codigo = "AQ", .Designacao = "Compra teste"}
     Public CodAb As New I_CodAbate With {.Codigo = "AB", .Designacao = "Abate teste"}
@@ -41,6 +44,10 @@ Public Class MapasFixture
         C = Item(903, New Date(Y - 3, 7, 1), 300, False)
         inv.GravaAlteracaoDoInventario(0, C.Pk_Inventario, 2, New Date(Y - 3, 8, 1), 100, 5, 20)
         inv.GravaAlteracaoDoInventario(0, C.Pk_Inventario, 3, New Date(Y - 3, 9, 1), -50, 5, 20)
+        D = Item(904, New Date(Y - 4, 1, 10), 1000)
+        inv.GravaAlteracaoDoInventario(0, D.Pk_Inventario, 2, New Date(Y - 3, 6, 1), 400, 4, 25)
+        E = Item(905, New Date(Y - 3, 3, 1), 500)
+        inv.GravaAlteracaoDoInventario(0, E.Pk_Inventario, 2, New Date(Y - 3, 4, 1), 100, 1, 100)
     End Sub
 
     Private Function Item(num As Integer, data As Date, valor As Double, Optional comAquisicao As Boolean = True) As I_Inventario
@@ -91,7 +98,7 @@ Public Class ImpressoesServiceTests
     Public Sub MapasF002_AcrescimosAlteracoesAbatesEAnos()
         Dim y = f.Y
         Dim acr = svc.ImprimirMapaF002_Acrescimo(y - 3)
-        Assert.Equal(2, acr.Rows.Count)
+        Assert.Equal(3, acr.Rows.Count)
         Valores({500, 500, 5}, Linha(acr, f.B), "ValorAquisicao", "ValorPatrimonialActualizado", "VidaUtil")
         Assert.Equal({"AQ", (y - 3).ToString()}, Textos(Linha(acr, f.B), "TipoAquisicao", "AnoAquisicao"))
         Valores({0, 0}, Linha(acr, f.C), "ValorAquisicao", "ValorPatrimonialActualizado")
@@ -99,7 +106,7 @@ Public Class ImpressoesServiceTests
 
         ' The year's latest alteration, at its exact amount.
         Dim alt = svc.ImprimirMapaF002_Alteracao(y - 3)
-        Assert.Equal(2, alt.Rows.Count)
+        Assert.Equal(4, alt.Rows.Count)
         Valores({-100.4, 399.6}, Linha(alt, f.B), "ValorAlteracoes", "ValorPatrimonialActualizado")
         Valores({-50, -50}, Linha(alt, f.C), "ValorAlteracoes", "ValorPatrimonialActualizado")
         Dim altA = Linha(svc.ImprimirMapaF002_Alteracao(y - 2), f.A)
@@ -108,7 +115,7 @@ Public Class ImpressoesServiceTests
 
         ' Items live in Y-1; B written off that year carries its code and receipt.
         Dim aba = svc.ImprimirMapaF002_Abate(y - 1)
-        Assert.Equal(3, aba.Rows.Count)
+        Assert.Equal(4, aba.Rows.Count)
         Assert.Equal({"AB", (y - 1).ToString(), "R1"}, Textos(Linha(aba, f.B), "TipoAbate", "AnoAbate", "Receita_RubricaOrcamental"))
         Valores({50, 500}, Linha(aba, f.B), "Receita_Valor", "ValorPatrimonialActualizado")
         Valores({0, 1000}, Linha(aba, f.A), "Receita_Valor", "ValorAquisicao")
@@ -122,11 +129,14 @@ Public Class ImpressoesServiceTests
     Public Sub MapasF003_AcrescimosEDiminuicoesComAmortizacoes()
         Dim colunas = {"ValorAquisicaoProducaoOuOutro", "ValorVariacaoPatrimonial", "ValorPatrimonialActualizado", "AmortizacoesAnosAnteriores", "TaxasAmortizacoesDoAno", "ValoresAmortizacoesDoAno", "AmortizacoesAcumulados", "ValorPatrimonialLiquido"}
         Dim acr = svc.ImprimirMapaF003_DeAcrescimo(f.Y - 2)
-        Assert.Equal(2, acr.Rows.Count)
+        Assert.Equal(3, acr.Rows.Count)
         Dim a = Linha(acr, f.A)
         Assert.Equal({"113", "05", "02", "3-" & (f.Y - 4), "AQ", f.Cod(2)}, Textos(a, "CodigoClasse", "CodigoTipoBem", "CodigoBem", "DataFactoPatrimonial", "TipoAquisicao", "TipoVariacao"))
         Valores({1000, 400, 1400, 400, 25, 250, 650, 750}, a, colunas)
         Valores({0, 100, 100, 70, 20, 70, 140, -40}, Linha(acr, f.C), colunas)
+        Dim acr3 = svc.ImprimirMapaF003_DeAcrescimo(f.Y - 3)
+        Valores({1000, 400, 1400, 200, 25, 300, 500, 900}, Linha(acr3, f.D), colunas)
+        Valores({500, 100, 600, 0, 100, 600, 600, 0}, Linha(acr3, f.E), colunas)
 
         Dim dim_ = svc.ImprimirMapaF003_DeDiminuicao(f.Y - 2)
         Assert.Equal(2, dim_.Rows.Count)
@@ -139,14 +149,14 @@ Public Class ImpressoesServiceTests
     <Fact>
     Public Sub MapaF004_PatrimonioDoAno()
         Dim dt = svc.ImprimirMapaF004(f.Y - 2)
-        Assert.Equal(3, dt.Rows.Count)
+        Assert.Equal(4, dt.Rows.Count)
         Dim a = dt.Rows(0) ' rows follow the items: A first
         Assert.Equal({"113", "05", "02", "Bem de mapa"}, Textos(a, "CodigoClasse", "CodigoTipoBem", "CodigoBem", "DescricaoBem"))
         ' All alterations count in the initial gross (1000 + 400 + 0); the GR (key 2) is an increase;
         ' the year's charge is 250, the accumulated one 400 (Y-4 and Y-3).
         Valores({1400, 1000, 1000, 0, 400, 400, 0, 0, 250, 400, 250, 1800, 1400, 400, 400}, a,
                 dt.Columns.Cast(Of DataColumn).Skip(4).Select(Function(c) c.ColumnName).ToArray())
-        Assert.Equal(2, svc.ImprimirMapaF004(f.Y - 1).Rows.Count) ' B written off in Y-1
+        Assert.Equal(3, svc.ImprimirMapaF004(f.Y - 1).Rows.Count) ' B written off in Y-1
     End Sub
 
 End Class

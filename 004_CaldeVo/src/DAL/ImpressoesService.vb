@@ -1002,16 +1002,14 @@ Public Class ImpressoesService
                     If (_ValorLiquidoCalculo < _AmortizacaoAno) Then
                         _AmortizacaoAno = _AmortizacaoAno + _ValorLiquidoCalculo
                         _ValorLiquidoCalculo = 0
-                        Exit For
                     End If
 
                 End If
                 MapaFinal.Add(New Dto.DTOAmortizacao(New Date(mInventario.Data.Year, 12, 31), "", "", 0, 0, Taxa, _AmortizacaoAno, _ValorLiquidoCalculo))
 
                 ' Despite the name, this holds the base that the next year's alterations are added
-                ' to. After the first year it is the gross value; after each later year it is the
-                ' net value left.
-                AmortizacaoAcumulada = mInventario.ValorBruto
+                ' to: the net value left after each year.
+                AmortizacaoAcumulada = _ValorLiquidoCalculo
                 If _ValorLiquidoCalculo <> 0 Then
 
                 Else
